@@ -253,6 +253,7 @@ Public Class MainScreen
             If LoadBLDataThread IsNot Nothing Then
                 LoadBLDataThread.Abort()
             End If
+            RemoveHandler MyBase.Closing, AddressOf MainScreen_Closing
             Application.Exit()
         End If
 
@@ -728,8 +729,7 @@ Public Class MainScreen
         Dim xmlnode As System.Xml.XmlNode = Nothing
         Dim xmlfile As New System.Xml.XmlDocument
 
-        LoadDefinitionLabel.Invoke(New ChangeLabel(AddressOf SetLabelText),
-                            New Object() {rm.GetString("LoadSettings", ci)})
+        SetLabelText(rm.GetString("LoadSettings", ci))
         Try
             xmlfile.Load(FILENAME_SETTINGS)
             Dim xmlnodes As System.Xml.XmlNodeList

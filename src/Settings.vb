@@ -232,6 +232,12 @@ Public Class Settings
 
     End Sub
 
+    Private Sub DefFileSpeedTestLabel_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        ' LoadDefinition measures the load and shows the time itself.
+        current_test_loaddeffiletime = True
+        MainScreen.LoadDefinition()
+    End Sub
+
     Private Sub PrivacyStatementLabel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PrivacyStatementLabel.Click
         MsgBox(rm.GetString("PSContent", ci), MsgBoxStyle.Information, rm.GetString("PrivacyStatement", ci))
     End Sub

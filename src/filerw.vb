@@ -4,8 +4,7 @@ Imports System.IO
 Module filerw
     Private writetologfile As String
     ''' <summary>
-    ''' Shared by XMLFileValidate and ValidationEventHandler and never cleared in this module, so
-    ''' once it is set, every later XMLFileValidate call returns True.
+    ''' Shared by XMLFileValidate and ValidationEventHandler; cleared at the start of each validation.
     ''' </summary>
     Private anyerror As Boolean = False
 
@@ -22,7 +21,7 @@ Module filerw
             MainScreen.LoadInternBlacklist()
         Catch ex As Exception
             WriteLogFile(FILENAME_ERRORLOG, FILENAME_INTERNBLACKLIST & " write error - " & del_phonenumber & " delete failed. Details: " & vbCrLf & ex.Message)
-            MsgBox(rm.GetString("InterBLError", ci), MsgBoxStyle.Critical, rm.GetString("FileAccessError", ci))
+            MsgBox(rm.GetString("InternBLError", ci), MsgBoxStyle.Critical, rm.GetString("FileAccessError", ci))
         End Try
     End Sub
 
@@ -230,6 +229,7 @@ Module filerw
     ''' Returns True if the load failed or any schema error was reported; warnings are only logged.
     ''' </summary>
     Public Function XMLFileValidate(ByVal xmlfilename As String, ByVal xsdfilename As String, ByVal logfile As String)
+        anyerror = False
         Try
             Dim XMLValidator As XmlDocument = New XmlDocument()
             Dim schemafile As String = xsdfilename

@@ -95,7 +95,7 @@ Module mainmodule
     ''' Module fields initialise in declaration order, so this must stay above the FILENAME_ paths
     ''' that combine with it.
     ''' </summary>
-    Public global_application_fullpath As String = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
+    Public global_application_fullpath As String = Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase).LocalPath)
     Public global_application_exename As String = Path.GetFileName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
     Public global_disable_firewall As Boolean
     Public global_original_ringtone_script As String

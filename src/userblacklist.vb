@@ -77,7 +77,7 @@ Public Class UserBlacklist
         Dim ans As MsgBoxResult, id As String
 
         id = userblacklist_id(ListView1.SelectedIndices(0))
-        ans = MsgBox(rm.GetString("SureToDelete", ci), MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, rm.GetString("Delete Record", ci))
+        ans = MsgBox(rm.GetString("SureToDelete", ci), MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, rm.GetString("DeleteRecord", ci))
 
         If ans = MsgBoxResult.Yes Then
             DeleteRecord(id)
