@@ -66,7 +66,7 @@ Partial Class AlertScreenIncoming
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(220, 105)
+        Me.ClientSize = New System.Drawing.Size(220, 130)
         Me.ControlBox = False
         Me.Controls.Add(Me.ActionLabel)
         Me.Controls.Add(Me.ListLabel)

@@ -780,7 +780,7 @@ Public Class MainScreen
                 End If
                 '/*******************************************************************/
                 settings_system_firstrun = CBool(xmlnode.SelectSingleNode("firstrun").InnerText)
-                settings_system_lang = CStr(xmlnode.SelectSingleNode("lang").InnerText)
+                settings_system_lang = CStr(xmlnode.SelectSingleNode("lang").InnerText).Trim
                 '/*******************************************************************/
             Next
 

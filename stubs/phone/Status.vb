@@ -59,7 +59,11 @@ Namespace Microsoft.WindowsMobile.Status
             If creator Is Nothing Then
                 RaiseEvent Changed(Me, New ChangeEventArgs)
             Else
-                creator.Post(Sub(state) RaiseEvent Changed(Me, New ChangeEventArgs), Nothing)
+                Try
+                    creator.Post(Sub(state) RaiseEvent Changed(Me, New ChangeEventArgs), Nothing)
+                Catch ex As InvalidOperationException
+                    ' The thread that made this object has closed its windows.
+                End Try
             End If
         End Sub
 

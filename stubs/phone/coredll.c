@@ -3,8 +3,6 @@
  * declares in "CoreDll.dll". Keys act on the stand-in phone's state file phone.txt beside this
  * library (see Status.vb); each key, window request and shortcut is reported on standard output
  * and appended to phone.log there. */
-#define _GNU_SOURCE
-#include <dlfcn.h>
 #include <errno.h>
 #include <libgen.h>
 #include <stdio.h>
@@ -15,14 +13,22 @@
 #define ERROR_NOT_SUPPORTED 50
 #define ERROR_INSUFFICIENT_BUFFER 122
 
+/* The folder of this library, as mapped into the process, holds the phone's files. */
 static void beside(char *out, size_t size, const char *name)
 {
-    Dl_info info;
-    char dir[4096] = ".";
-    if (dladdr((void *)beside, &info) && info.dli_fname) {
-        snprintf(dir, sizeof dir, "%s", info.dli_fname);
-        snprintf(dir, sizeof dir, "%s", dirname(dir));
+    char line[4400], dir[4096] = ".";
+    char *path;
+    FILE *maps = fopen("/proc/self/maps", "r");
+    while (maps && fgets(line, sizeof line, maps)) {
+        path = strchr(line, '/');
+        if (path && strstr(path, "/libCoreDll.so")) {
+            path[strcspn(path, "\n")] = 0;
+            snprintf(dir, sizeof dir, "%s", dirname(path));
+            break;
+        }
     }
+    if (maps)
+        fclose(maps);
     snprintf(out, size, "%s/%s", dir, name);
 }
 

@@ -1,0 +1,185 @@
+Imports Microsoft.Win32
+
+''' <summary>
+''' Incoming calls on the stand-in phone, from the program's start.
+''' </summary>
+Public Class CallTests
+    Private Const Contacts As String = "contact=Alice Chan|9123-4567"
+
+    ''' <summary>
+    ''' Default settings with a user blacklist range rule (hang up) and single-number rule (alert),
+    ''' one intern blacklist entry, and actions that tell the lists apart.
+    ''' </summary>
+    Private Sub ScreeningSetup()
+        DefaultSettings()
+        EditSetting("protection/privatenumber", "2")
+        EditSetting("protection/internblacklist", "2")
+        EditSetting("protection/maindb", "2")
+        EditSetting("protection/rangedb", "3")
+        EditSetting("general/pickuphangupdelay1", "50")
+        EditSetting("general/pickuphangupdelay2", "50")
+        EditSetting("general/autoreport", "True")
+        File.WriteAllText(Path.Combine(Folder, "userblacklist.xml"), _
+            "<blacklist><record id=""r1""><phonenumberstart>30020000</phonenumberstart><phonenumberend>30020099</phonenumberend><rulename>Range rule</rulename><action>2</action></record>" & _
+            "<record id=""r2""><phonenumberstart>61234567</phonenumberstart><phonenumberend></phonenumberend><rulename>Single rule</rulename><action>1</action></record></blacklist>")
+        File.WriteAllText(Path.Combine(Folder, "internblacklist.xml"), _
+            "<internblacklist><record><phonenumber>27778888</phonenumber><companyname>Reported Co</companyname></record></internblacklist>")
+        Phone(Contacts, "incomingcall=False")
+    End Sub
+
+    Private Sub Ring(ByVal number As String)
+        Phone(Contacts, "incomingcall=True", "callernumber=" & number)
+    End Sub
+
+    <Theory>
+    <InlineData("85230020055", "key 115", "30020055", "2", "")>
+    <InlineData("61234567", "User Blacklist|Single rule", "61234567", "1", "")>
+    <InlineData("85227778888", "key 115", "27778888", "2", "94")>
+    <InlineData("91234567", "Contact|Alice Chan", "", "", "")>
+    <InlineData("25550900", "Whitelist|City Hospital", "", "", "")>
+    <InlineData("85225550101", "key 115", "25550101", "2", "94")>
+    <InlineData("30015555", "key 114 down,key 114 up,key 115", "30015555", "3", "94")>
+    <InlineData("99998888", "Unknown number|99998888", "", "", "")>
+    <InlineData("", "key 115", "", "", "")>
+    Sub CallIsHandledByItsListAndAction(ByVal number As String, ByVal outcome As String, ByVal loggedNumber As String, ByVal loggedAction As String, ByVal reportedNature As String)
+        ScreeningSetup()
+        Dim alert As String = Nothing
+        Answer(Sub(f)
+                   Dim screen As AlertScreenIncoming = CType(f, AlertScreenIncoming)
+                   alert = screen.ListLabel.Text & "|" & screen.CompanyNameLabel.Text.Split(":"c)(1).Trim
+                   screen.MenuItem1.PerformClick()
+               End Sub)
+        RunProgram(Sub()
+                       Ring(number)
+                       WaitFor(Function() alert IsNot Nothing OrElse ReadText("phone.log").Contains("key 115 up"))
+                       If loggedNumber <> "" Then
+                           Assert.Contains("1 junk call(s) identified", Forms.MainScreen.MessageLabel.Text)
+                       Else
+                           Assert.Equal(0, current_unread_blocked_calls_count)
+                       End If
+                   End Sub)
+
+        If outcome.StartsWith("key") Then
+            Assert.Null(alert)
+            Assert.StartsWith(outcome, ReadText("phone.log").Replace(vbLf, ",").Replace("down,key 115", "").Trim(","c))
+        Else
+            Assert.Equal(outcome, alert)
+            Assert.DoesNotContain("key", ReadText("phone.log"))
+        End If
+        Assert.Equal(If(loggedNumber = "", New String() {}, {loggedNumber}), XmlValues("protectionlog.xml", "//record/phonenumber"))
+        Assert.Equal(If(loggedAction = "", New String() {}, {loggedAction}), XmlValues("protectionlog.xml", "//record/actiontaken"))
+        Assert.Equal(If(reportedNature = "", New String() {}, {reportedNature}), XmlValues("submitqueue.xml", "//record/companycat"))
+    End Sub
+
+    <Fact>
+    Sub TemporaryDisableStopsScreening()
+        ScreeningSetup()
+        RunProgram(Sub()
+                       Forms.MainScreen.MenuItem17.PerformClick()
+                       Assert.True(Forms.MainScreen.MenuItem17.Checked)
+                       Assert.Equal("Protection is disabled.", Forms.MainScreen.MessageLabel.Text)
+                       Ring("85225550101")
+                       Dim until As Date = Now.AddSeconds(1.5)
+                       WaitFor(Function() Now > until)
+                   End Sub)
+        Assert.Equal("", ReadText("phone.log"))
+        Assert.Empty(XmlValues("protectionlog.xml", "//record"))
+    End Sub
+
+    <Fact>
+    Sub BenchmarkShowsItsTimingBoxWhenACallArrives()
+        ScreeningSetup()
+        Dim callNow As Form = Nothing
+        Answer(Sub(f) Press(CType(f, Settings).BenchmarkLink), _
+               Click("OK"), _
+               Sub(f)
+                   callNow = f
+                   Ring("99998888")
+               End Sub, _
+               Sub(f)
+                   Click("OK")(f)
+                   Click("OK")(callNow)
+                   CType(Forms.Settings, Settings).MenuItem2.PerformClick()
+               End Sub)
+        RunProgram(Sub()
+                       Forms.MainScreen.MenuItem8.PerformClick()
+                   End Sub)
+        Assert.StartsWith("Benchmark: Test completed", Answered(3))
+        Assert.Contains("key 115 down", ReadText("phone.log"))
+        Assert.False(current_benchmark_mode)
+    End Sub
+
+    <Fact>
+    Sub UniqueIdComesFromTheDeviceIdAndAllowsReporting()
+        DefaultSettings()
+        Answer(Sub(f)
+                   Press(CType(f, Settings).ShowUniqueIDLabel)
+                   CType(f, Settings).MenuItem2.PerformClick()
+               End Sub, Click("OK"))
+        RunProgram(Sub()
+                       Assert.True(global_allow_report_caller)
+                       Assert.False(Forms.MainScreen.MessagePanel.Visible)
+                       Forms.MainScreen.MenuItem8.PerformClick()
+                   End Sub)
+        Assert.Matches("^Unique ID: [0-9a-f]{32}$", Answered(1))
+        Assert.Equal(Answered(1).Substring(11), userid.ReadDeviceIDtoUserID())
+    End Sub
+
+    <Fact>
+    Sub AutostartWritesAndDeletesTheStartupShortcut()
+        DefaultSettings()
+        Dim shortcut As String = Environment.GetFolderPath(Environment.SpecialFolder.Startup) & "\Call Advisor.lnk"
+        File.Delete(shortcut)
+        Dim tick As Action(Of Boolean) = Sub(value)
+                                             Answer(Sub(f)
+                                                        CType(f, Settings).Autostart.Checked = value
+                                                        CType(f, Settings).MenuItem1.PerformClick()
+                                                    End Sub)
+                                             Forms.MainScreen.MenuItem8.PerformClick()
+                                         End Sub
+        Dim written As String = Nothing
+        RunProgram(Sub()
+                       tick(True)
+                       written = File.ReadAllText(shortcut)
+                       tick(False)
+                   End Sub)
+        Dim target As String = """" & Path.Combine(Folder, "VeldeFenCallAdvisor.exe") & """ /minimize"
+        Assert.Equal(target.Length & "#" & target, written)
+        Assert.False(File.Exists(shortcut))
+    End Sub
+
+    <Fact>
+    Sub RejectedCallLowersTheMissedCallCount()
+        ScreeningSetup()
+        EditSetting("general/dismissmissedcall", "True")
+        Registry.SetValue("HKEY_CURRENT_USER\System\State\Phone", "Missed Call Count", 3)
+        RunProgram(Sub()
+                       Ring("85225550101")
+                       WaitFor(Function() ReadText("phone.log").Contains("key 115 up"))
+                   End Sub)
+        Assert.Equal(2, Registry.GetValue("HKEY_CURRENT_USER\System\State\Phone", "Missed Call Count", 0))
+    End Sub
+
+    <Fact>
+    Sub ImportFromContactsFillsRuleNameAndStartNumber()
+        DefaultSettings()
+        Phone(Contacts)
+        Dim filled As String = Nothing
+        Answer(Sub(f)
+                   CType(f, UserBlacklist).MenuItem3.PerformClick()
+                   CType(f, UserBlacklist).MenuItem2.PerformClick()
+               End Sub, _
+               Sub(f)
+                   Dim rule As UserBlacklistForm = CType(f, UserBlacklistForm)
+                   Press(rule.ImportFromContactsLink)
+                   filled = rule.RuleNameTextBox.Text & "|" & rule.phonenumberstartTextBox.Text
+                   rule.MenuItem2.PerformClick()
+               End Sub, _
+               Sub(f)
+                   AllControls(f).OfType(Of ListBox).Single.SelectedIndex = 0
+                   f.AcceptButton.PerformClick()
+               End Sub)
+        RunProgram(Sub() Forms.MainScreen.MenuItem9.PerformClick())
+        Assert.Equal("Alice Chan|91234567", filled)
+    End Sub
+End Class
