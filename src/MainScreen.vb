@@ -533,12 +533,12 @@ Public Class MainScreen
                 definition_maindb_phonenumber(count) = xmlnode.SelectSingleNode("pn").InnerText
                 definition_maindb_companyname(count) = xmlnode.SelectSingleNode("cn").InnerText
                 If CInt(count Mod (xmlnodes.Count / 10)) = 0 Then
-                    ProgressBar1.Invoke(New ChangeProgressBar(AddressOf SetProgressBarValue),
+                    Me.Invoke(New ChangeProgressBar(AddressOf SetProgressBarValue),
                                         New Object() {count, xmlnodes.Count, True})
                 End If
             Next
 
-            ProgressBar1.Invoke(New ChangeProgressBar(AddressOf SetProgressBarValue),
+            Me.Invoke(New ChangeProgressBar(AddressOf SetProgressBarValue),
                                     New Object() {0, 0, False})
 
             '====================定義檔案whitelist:白單中之特定電話及類型====================
@@ -582,12 +582,12 @@ Public Class MainScreen
                 definition_rangedb_phonenumberend(rangecount) = xmlnode.SelectSingleNode("pne").InnerText
                 definition_rangedb_companyname(rangecount) = xmlnode.SelectSingleNode("cn").InnerText
                 If CInt(rangecount Mod (xmlnodes.Count / 10)) = 0 Then
-                    ProgressBar1.Invoke(New ChangeProgressBar(AddressOf SetProgressBarValue),
+                    Me.Invoke(New ChangeProgressBar(AddressOf SetProgressBarValue),
                                         New Object() {rangecount, xmlnodes.Count, True})
                 End If
             Next
 
-            ProgressBar1.Invoke(New ChangeProgressBar(AddressOf SetProgressBarValue),
+            Me.Invoke(New ChangeProgressBar(AddressOf SetProgressBarValue),
                                     New Object() {0, 0, False})
 
         Catch ex As Exception
@@ -1061,7 +1061,7 @@ Public Class MainScreen
                                 New Object() {rm.GetString("CheckInternBL", ci)})
             LoadInternBlacklist()
             WriteLogFile(FILENAME_TRANSFERLOG, "Checking Intern Blacklist")
-            CheckInternBLandDelete()
+            Me.Invoke(New MethodInvoker(AddressOf CheckInternBLandDelete))
             WriteLogFile(FILENAME_TRANSFERLOG, "Check Intern Blacklist Done")
         End If
         'All procedure is done
@@ -1077,10 +1077,10 @@ Public Class MainScreen
 
 
     Public Sub CheckInternBLandDelete()
-        For x As Integer = LBound(internblacklist_phonenumber) To _
-                           UBound(internblacklist_phonenumber)
+        For x As Integer = UBound(internblacklist_phonenumber) To _
+                           LBound(internblacklist_phonenumber) Step -1
             'Check all internblacklist entry
-            If CheckAllList(internblacklist_phonenumber(x)) Then
+            If CheckAllList(internblacklist_phonenumber(x), False) Then
                 'If the call phone number is exist in the other lists, remove it from the intern Blacklist.
                 WriteLogFile(FILENAME_TRANSFERLOG, "Delete Intern Blacklist entry: " & internblacklist_phonenumber(x))
                 DeleteInternBlacklist(internblacklist_phonenumber(x))
@@ -1115,9 +1115,11 @@ Public Class MainScreen
 
             If res.StatusCode = System.Net.HttpStatusCode.OK Or System.Net.HttpStatusCode.Accepted Then
                 WriteLogFile(FILENAME_TRANSFERLOG, "Transfer sucessed, response code " & CStr(res.StatusCode) & " - " & res.StatusDescription)
+                res.Close()
                 Return True
             Else
                 WriteLogFile(FILENAME_TRANSFERLOG, "Transfer failed, response code " & CStr(res.StatusCode) & " - " & res.StatusDescription)
+                res.Close()
                 Return False
             End If
         Catch ex As Exception
@@ -1157,6 +1159,7 @@ Public Class MainScreen
                 LoadDefinitionLabel.Invoke(New ChangeLabel(AddressOf SetLabelText),
                                 New Object() {rm.GetString("DataAlreadyLatest", ci)})
                 WriteLogFile(FILENAME_TRANSFERLOG, "No need to update")
+                res.Close()
                 Return filedate
             Else
                 'download the definition file as it has been updated 
@@ -1181,14 +1184,14 @@ Public Class MainScreen
 
                     bytesdownload += bytesread
                     If CInt(bytesdownload / 1024) Mod CInt(filelength / 1024 / 10) = 0 Then
-                        ProgressBar1.Invoke(New ChangeProgressBar(AddressOf SetProgressBarValue),
+                        Me.Invoke(New ChangeProgressBar(AddressOf SetProgressBarValue),
                                             New Object() {CInt(bytesdownload / 1024),
                                                           CInt(filelength / 1024),
                                                           True})
                     End If
                 Loop Until bytesread = 0
 
-                ProgressBar1.Invoke(New ChangeProgressBar(AddressOf SetProgressBarValue),
+                Me.Invoke(New ChangeProgressBar(AddressOf SetProgressBarValue),
                                     New Object() {0, 0, False})
                 rs.Close()
                 FileStream.Close()

@@ -304,16 +304,18 @@ SkipLoop:
     End Function
 
     'Check incoming call
-    Public Function CheckAllList(check_phonenumber As String) As Boolean
+    Public Function CheckAllList(check_phonenumber As String, Optional ByVal check_internblacklist As Boolean = True) As Boolean
 
-        'Check Intern Blacklist
-        For i As Integer = LBound(internblacklist_phonenumber) To UBound(internblacklist_phonenumber)
-            ' Suffix match, so a stored number without country or area prefix still matches the
-            ' full caller ID.
-            If check_phonenumber.EndsWith(internblacklist_phonenumber(i)) Then
-                Return True
+        'Check Intern Blacklist, unless the number's place on the other lists is asked
+        If check_internblacklist Then
+            For i As Integer = LBound(internblacklist_phonenumber) To UBound(internblacklist_phonenumber)
+                ' Suffix match, so a stored number without country or area prefix still matches the
+                ' full caller ID.
+                If check_phonenumber.EndsWith(internblacklist_phonenumber(i)) Then
+                    Return True
             End If
         Next
+        End If
 
         'Check User's Private Blacklist
         For z As Integer = LBound(userblacklist_id) To UBound(userblacklist_id)

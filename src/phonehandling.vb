@@ -320,10 +320,10 @@ Module phonehandling
                         endexceutiontime = DateTime.Now.TimeOfDay
                         benchmark_timerecord(8) = endexceutiontime.TotalMilliseconds - startexceutiontime.TotalMilliseconds
                         MsgBox("Test completed" & vbNewLine & vbNewLine & "Items" & vbTab & "Response Time(ms)" & vbNewLine _
-                        & "Notify of phone call" & vbTab & benchmark_timerecord(2) & vbNewLine _
-                        & "1)Custom Blacklist" & vbTab & benchmark_timerecord(3) & vbNewLine _
-                        & "2)Contacts" & vbTab & benchmark_timerecord(4) & vbNewLine _
-                        & "3)Intern Blacklist" & vbTab & benchmark_timerecord(5) & vbNewLine _
+                        & "Notify of phone call" & vbTab & benchmark_timerecord(1) & vbNewLine _
+                        & "1)Custom Blacklist" & vbTab & benchmark_timerecord(2) & vbNewLine _
+                        & "2)Contacts" & vbTab & benchmark_timerecord(3) & vbNewLine _
+                        & "3)Intern Blacklist" & vbTab & benchmark_timerecord(4) & vbNewLine _
                         & "4)Main Blacklist" & vbTab & benchmark_timerecord(6) & vbNewLine _
                         & "5)Suspicious Range" & vbTab & benchmark_timerecord(7) & vbNewLine _
                         & "Hangup" & vbTab & benchmark_timerecord(8), MsgBoxStyle.Information, "Benchmark")

@@ -182,4 +182,91 @@ Public Class CallTests
         RunProgram(Sub() Forms.MainScreen.MenuItem9.PerformClick())
         Assert.Equal("Alice Chan|91234567", filled)
     End Sub
+    <Theory>
+    <InlineData("25550102", "User Blacklist")>
+    <InlineData("27778888", "Contact")>
+    <InlineData("35550103", "key 114")>
+    Sub EarlierListsWin(ByVal number As String, ByVal winner As String)
+        ScreeningSetup()
+        EditSetting("protection/internblacklist", "3")
+        File.WriteAllText(Path.Combine(Folder, "userblacklist.xml"), _
+            "<blacklist><record id=""r1""><phonenumberstart>25550102</phonenumberstart><phonenumberend></phonenumberend><rulename>Mine</rulename><action>1</action></record></blacklist>")
+        File.WriteAllText(Path.Combine(Folder, "internblacklist.xml"), _
+            "<internblacklist><record><phonenumber>27778888</phonenumber><companyname>A</companyname></record>" & _
+            "<record><phonenumber>35550103</phonenumber><companyname>B</companyname></record></internblacklist>")
+        Dim alert As String = Nothing
+        Answer(Sub(f)
+                   alert = CType(f, AlertScreenIncoming).ListLabel.Text
+                   CType(f, AlertScreenIncoming).MenuItem1.PerformClick()
+               End Sub)
+        RunProgram(Sub()
+                       Phone("contact=Bob Lee|27778888", "incomingcall=True", "callernumber=" & number)
+                       WaitFor(Function() alert IsNot Nothing OrElse ReadText("phone.log").Contains("key 115 up"))
+                   End Sub)
+        If winner.StartsWith("key") Then
+            Assert.StartsWith(winner, ReadText("phone.log"))
+        Else
+            Assert.Equal(winner, alert)
+        End If
+    End Sub
+
+    <Theory>
+    <InlineData("85227778888", True)>
+    <InlineData("15550123", True)>
+    <InlineData("15550200", False)>
+    <InlineData("6660000", True)>
+    <InlineData("6660001", False)>
+    <InlineData("85225550101", True)>
+    <InlineData("30015555", True)>
+    <InlineData("3001555", False)>
+    <InlineData("99998888", False)>
+    Sub CheckAllListMatchesSuffixesTrailingDigitRangesAndSingleNumbers(ByVal number As String, ByVal listed As Boolean)
+        FreshStart()
+        internblacklist_phonenumber = {"27778888"}
+        userblacklist_id = {"a", "b"}
+        userblacklist_phonenumberstart = {"5550100", "6660000"}
+        userblacklist_phonenumberend = {"5550199", ""}
+        definition_maindb_id = {"BL1"}
+        definition_maindb_phonenumber = {"25550101"}
+        definition_rangedb_id = {"RD1"}
+        definition_rangedb_phonenumberstart = {"30010000"}
+        definition_rangedb_phonenumberend = {"30019999"}
+        Assert.Equal(listed, CheckAllList(number))
+    End Sub
+
+    <Theory>
+    <InlineData("wifi=True", "", True)>
+    <InlineData("wifi=True,battery=Low", "", False)>
+    <InlineData("battery=Critical", "lowbatteryupdate", True)>
+    <InlineData("roaming=True", "usedataplan", False)>
+    <InlineData("roaming=True", "usedataplan,useroamingdata", True)>
+    <InlineData("sync=True", "", True)>
+    Sub TimeNotificationStartsAScheduledUpdateWhenItsConditionsHold(ByVal phoneState As String, ByVal allowed As String, ByVal updates As Boolean)
+        DefaultSettings()
+        EditSetting("autoupdate/period", "6")
+        EditSetting("definition/preferreduploadserver", "127.0.0.1:9")
+        EditSetting("definition/preferreddownloadserver", "127.0.0.1:9")
+        For Each condition As String In allowed.Split(","c).Where(Function(c) c <> "")
+            EditSetting("autoupdate/" & condition, "True")
+        Next
+        Dim state() As String = phoneState.Split(","c)
+        Phone(state)
+        RunProgram(Sub()
+                       Phone(state.Concat({"clock=" & Now.Ticks}).ToArray)
+                       Dim until As Date = Now.AddSeconds(3)
+                       WaitFor(Function() ReadText("translog.txt").Contains("Download procedure end") OrElse Now > until)
+                   End Sub)
+        Assert.Equal(updates, ReadText("translog.txt").Contains("Auto data sync started: Scheduled"))
+    End Sub
+
+    <Fact>
+    Sub RunInBackgroundClosingAndMinimizeStartAskToMinimize()
+        DefaultSettings()
+        RunProgram(Sub()
+                       Forms.MainScreen.MenuItem4.PerformClick()
+                       Forms.MainScreen.Close()
+                       Assert.True(Forms.MainScreen.Visible)
+                   End Sub, "/minimize")
+        Assert.Equal({"ShowWindow 6", "ShowWindow 6", "ShowWindow 6"}, ReadText("phone.log").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries))
+    End Sub
 End Class

@@ -123,6 +123,7 @@ Friend Module Harness
         Dim phoneState As Type = GetType(Microsoft.WindowsMobile.Status.SystemState).Assembly.GetType("Microsoft.WindowsMobile.Status.PhoneState")
         CType(phoneState.GetField("watchers", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), System.Collections.IList).Clear()
         OnUi(Sub()
+                 Dim screen As MainScreen = Nothing
                  Dim starter As New Windows.Forms.Timer With {.Interval = 100}
                  Dim answerer As New Windows.Forms.Timer With {.Interval = 100}
                  AddHandler answerer.Tick, AddressOf AnswerNext
@@ -130,6 +131,7 @@ Friend Module Harness
                                               If Not Forms.MainScreen.Visible OrElse Forms.MainScreen.LoadBLDataThread Is Nothing Then Return
                                               If Application.OpenForms.Cast(Of Form).Any(Function(f) f.Visible AndAlso Not TypeOf f Is MainScreen) Then Return
                                               starter.Stop()
+                                              screen = Forms.MainScreen
                                               Try
                                                   WaitFor(Function() Forms.MainScreen.LoadBLDataThread IsNot Nothing AndAlso Not Forms.MainScreen.LoadBLDataThread.IsAlive)
                                                   whileRunning()
@@ -143,6 +145,11 @@ Friend Module Harness
                  main(args)
                  starter.Dispose()
                  answerer.Dispose()
+                 ' The process ends here on the phone; in the test process the screen's timer would run on.
+                 If screen IsNot Nothing Then
+                     screen.UpdateAniTimer.Stop()
+                     screen.Dispose()
+                 End If
              End Sub)
         If failure Is Nothing AndAlso crash IsNot Nothing Then failure = New InvalidOperationException("the program failed", crash)
         crash = Nothing
