@@ -313,8 +313,8 @@ SkipLoop:
                 ' full caller ID.
                 If check_phonenumber.EndsWith(internblacklist_phonenumber(i)) Then
                     Return True
-            End If
-        Next
+                End If
+            Next
         End If
 
         'Check User's Private Blacklist
