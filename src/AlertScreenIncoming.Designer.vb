@@ -38,7 +38,6 @@ Partial Class AlertScreenIncoming
         '
         'PhoneNumberLabel
         '
-        Me.PhoneNumberLabel.Font = New System.Drawing.Font("Tahoma", 10.0!, System.Drawing.FontStyle.Bold)
         Me.PhoneNumberLabel.Location = New System.Drawing.Point(5, 5)
         Me.PhoneNumberLabel.Name = "PhoneNumberLabel"
         Me.PhoneNumberLabel.Size = New System.Drawing.Size(210, 20)
