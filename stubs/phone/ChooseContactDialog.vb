@@ -1,6 +1,5 @@
 ' Stand-in for the phone's contact picker (Microsoft.WindowsMobile.Forms). The phone is a device
 ' this machine lacks: this small modal list offers the numbers of the contacts in phone.txt.
-Imports System.Windows.Forms
 Imports Microsoft.WindowsMobile.PocketOutlook
 
 Namespace Microsoft.WindowsMobile.Forms
