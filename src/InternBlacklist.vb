@@ -9,7 +9,7 @@ Public Class InternBlacklist
         MenuItem7.Text = rm.GetString("Back", ci)
         MenuItem2.Text = rm.GetString("Menu", ci)
         MenuItem3.Text = rm.GetString("Delete", ci)
-
+        RefreshScreen()
     End Sub
 
     Private Sub RefreshScreen()
@@ -31,11 +31,13 @@ Public Class InternBlacklist
 
     Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
         Dim aa As MsgBoxResult
+        ' A top-level node's Index equals its array index because RefreshScreen adds nodes in array
+        ' order. It is read before the box, whose closing repaints and so rebuilds the tree.
+        Dim index As Integer = TreeView1.SelectedNode.Index
         aa = MsgBox(rm.GetString("SureToDelete", ci), MsgBoxStyle.Question + MsgBoxStyle.YesNo, rm.GetString("DeleteRecord", ci))
         If aa = MsgBoxResult.Yes Then
-            ' A top-level node's Index equals its array index because RefreshScreen adds nodes in
-            ' array order.
-            DeleteInternBlacklist(internblacklist_phonenumber(TreeView1.SelectedNode.Index))
+            DeleteInternBlacklist(internblacklist_phonenumber(index))
+            RefreshScreen()
         End If
     End Sub
 

@@ -136,13 +136,14 @@ Public Class ProtectionLog
 
 
     Private Sub MenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem5.Click
+        ' SelectedIndices(0) is only reached from the menu, which is enabled only while a row is
+        ' selected. It is read before the box, whose closing repaints and so rebuilds the list.
+        Dim selected As Integer = ListView1.SelectedIndices(0)
         Dim rtn As MsgBoxResult = MsgBox(rm.GetString("SureToDelete", ci), MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, rm.GetString("DeleteRecord", ci))
         If (rtn = MsgBoxResult.Yes) Then
             Dim n As Integer
             For n = LBound(protectionlog_datetime) To UBound(protectionlog_datetime)
-                ' SelectedIndices(0) is only reached from the menu, which is enabled only while a
-                ' row is selected.
-                If (protectionlog_treeindex(n) = ListView1.SelectedIndices(0)) Then
+                If (protectionlog_treeindex(n) = selected) Then
                     DeleteRecord(protectionlog_datetime(n))
                     RefreshScreen()
                     Exit For
@@ -169,8 +170,10 @@ Public Class ProtectionLog
 
     Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
         Dim n As Integer
+        ' Read once: the loop goes on after a window below, whose closing may rebuild the list.
+        Dim selected As Integer = ListView1.SelectedIndices(0)
         For n = LBound(protectionlog_datetime) To UBound(protectionlog_datetime)
-            If (protectionlog_treeindex(n) = ListView1.SelectedIndices(0)) Then
+            If (protectionlog_treeindex(n) = selected) Then
                 Dim k As Integer
                 For k = LBound(userblacklist_id) To UBound(userblacklist_id)
                     ' An empty end number makes the entry a single number. The range is inclusive.

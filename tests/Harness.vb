@@ -62,6 +62,10 @@ Friend Module Harness
         Return document.SelectNodes(xpath).Cast(Of XmlNode).Select(Function(n) n.InnerText).ToList
     End Function
 
+    Sub WriteFile(ByVal file As String, ByVal text As String)
+        IO.File.WriteAllText(Path.Combine(Folder, file), text)
+    End Sub
+
     Function ReadText(ByVal file As String) As String
         If Not IO.File.Exists(Path.Combine(Folder, file)) Then Return ""
         Return IO.File.ReadAllText(Path.Combine(Folder, file))
@@ -118,11 +122,12 @@ Friend Module Harness
     ''' </summary>
     Sub RunProgram(ByVal whileRunning As Action, ParamArray args() As String)
         Dim failure As Exception = Nothing
-        ' A start is a new process on the phone: the last run's notifications go with it.
+        ' A start is a new process on the phone: the last run's notifications and forms go with it.
         StateNotificationList.Clear()
         Dim phoneState As Type = GetType(Microsoft.WindowsMobile.Status.SystemState).Assembly.GetType("Microsoft.WindowsMobile.Status.PhoneState")
         CType(phoneState.GetField("watchers", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), System.Collections.IList).Clear()
         OnUi(Sub()
+                 DropForms()
                  Dim screen As MainScreen = Nothing
                  Dim starter As New Windows.Forms.Timer With {.Interval = 100}
                  Dim answerer As New Windows.Forms.Timer With {.Interval = 100}
@@ -154,6 +159,17 @@ Friend Module Harness
         If failure Is Nothing AndAlso crash IsNot Nothing Then failure = New InvalidOperationException("the program failed", crash)
         crash = Nothing
         If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
+    End Sub
+
+    ''' <summary>
+    ''' Disposes the last run's default form instances, so that this start makes its forms anew.
+    ''' </summary>
+    Private Sub DropForms()
+        For Each field As FieldInfo In Forms.GetType.GetFields()
+            If GetType(Form).IsAssignableFrom(field.FieldType) AndAlso field.GetValue(Forms) IsNot Nothing Then
+                Forms.GetType.GetProperty(field.Name.Substring(2)).SetValue(Forms, Nothing)
+            End If
+        Next
     End Sub
 
     Sub Quit()
@@ -203,6 +219,13 @@ Friend Module Harness
     ''' </summary>
     Sub Press(ByVal target As Control)
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, New Object() {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' Lets go of a key on a control, as a user does after pressing it.
+    ''' </summary>
+    Sub KeyUp(ByVal target As Control, ByVal key As Keys)
+        GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, New Object() {New KeyEventArgs(key)})
     End Sub
 
     Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)

@@ -1,0 +1,155 @@
+''' <summary>
+''' The protection settings and the settings screens, from the program's start.
+''' </summary>
+Public Class SettingsScreenTests
+    Private Shared Function Choices(ByVal screen As ProtectionSettings) As String
+        Return String.Join("|", {screen.PrivateNumber.Text, screen.InternBlacklistComboBox.Text, screen.maindb.Text, screen.rangedb.Text})
+    End Function
+
+    <Fact>
+    Sub ProtectionSettingsShowsTheSavedChoicesAndSavesNewOnes()
+        DefaultSettings()
+        EditSetting("protection/privatenumber", "2")
+        EditSetting("protection/internblacklist", "3")
+        Dim shown As String = Nothing
+        Answer(Sub(f)
+                   Dim screen As ProtectionSettings = CType(f, ProtectionSettings)
+                   shown = Choices(screen)
+                   screen.maindb.SelectedIndex = 2
+                   screen.rangedb.SelectedIndex = 1
+                   screen.MenuItem1.PerformClick()
+               End Sub)
+        RunProgram(Sub() Forms.MainScreen.MenuItem7.PerformClick())
+        Assert.Equal("Hang up|Pick up and hang up|Alert only|Alert only", shown)
+        Assert.Equal({"2", "3", "3", "2"}, XmlValues("settings.xml", "/settings/protection/*"))
+        Assert.Equal({CallHandling.Hangup, CallHandling.HangupPickup, CallHandling.HangupPickup, CallHandling.Hangup}, _
+                     {settings_protection_privatenumber, settings_protection_internblacklist, settings_protection_maindb, settings_protection_rangedb})
+    End Sub
+
+    <Fact>
+    Sub ProtectionSettingsBackLeavesTheChoices()
+        DefaultSettings()
+        Answer(Sub(f)
+                   CType(f, ProtectionSettings).maindb.SelectedIndex = 2
+                   CType(f, ProtectionSettings).MenuItem2.PerformClick()
+               End Sub)
+        RunProgram(Sub() Forms.MainScreen.MenuItem7.PerformClick())
+        Assert.Equal({"1", "1", "1", "1"}, XmlValues("settings.xml", "/settings/protection/*"))
+        Assert.Equal(CallHandling.AlertOnly, settings_protection_maindb)
+    End Sub
+
+    <Fact>
+    Sub SettingsSaveWritesAutoReportUpdatePeriodAndAlertPosition()
+        DefaultSettings()
+        Answer(Sub(f)
+                   Dim screen As Settings = CType(f, Settings)
+                   screen.AutoReport.Checked = True
+                   screen.UpdatePeriod.SelectedIndex = 4
+                   screen.UseDataPlanCheckBox.Checked = True
+                   screen.UseRoamingDataCheckBox.Checked = True
+                   screen.LowBatteryUpdate.Checked = True
+                   screen.XAxis.Text = "20"
+                   screen.YAxis.Text = "200"
+                   screen.MenuItem1.PerformClick()
+               End Sub)
+        RunProgram(Sub() Forms.MainScreen.MenuItem8.PerformClick())
+        Assert.Equal({"False", "True", "20", "200"}, XmlValues("settings.xml", "/settings/general/*").Take(4))
+        Assert.Equal({"48", "True", "True", "True"}, XmlValues("settings.xml", "/settings/autoupdate/*"))
+        Assert.True(settings_autoreport AndAlso settings_autoupdate_usedataplan AndAlso settings_autoupdate_useroamingdata AndAlso settings_autoupdate_lowbatteryupdate)
+        Assert.Equal({48, 20, 200}, {settings_autoupdate_period, settings_alertscreen_location_x, settings_alertscreen_location_y})
+    End Sub
+
+    <Fact>
+    Sub SettingsBackDiscardsTheChanges()
+        DefaultSettings()
+        Dim before As String = ReadText("settings.xml")
+        Answer(Sub(f)
+                   CType(f, Settings).AutoReport.Checked = True
+                   CType(f, Settings).XAxis.Text = "0"
+                   CType(f, Settings).MenuItem2.PerformClick()
+               End Sub)
+        RunProgram(Sub() Forms.MainScreen.MenuItem8.PerformClick())
+        Assert.Equal(before, ReadText("settings.xml"))
+        Assert.False(settings_autoreport)
+        ' The Settings form and the Quit box: no message about the position or the language.
+        Assert.Equal(2, Answered.Count)
+    End Sub
+
+    <Theory>
+    <InlineData("0", "150", "Input Error: Please enter a valid X position.")>
+    <InlineData("10", "top", "Input Error: Please enter a valid Y position.")>
+    Sub SettingsRefusesAZeroOrTextAlertPosition(ByVal x As String, ByVal y As String, ByVal message As String)
+        DefaultSettings()
+        Dim before As String = ReadText("settings.xml")
+        Answer(Sub(f)
+                   CType(f, Settings).XAxis.Text = x
+                   CType(f, Settings).YAxis.Text = y
+                   CType(f, Settings).MenuItem1.PerformClick()
+                   CType(f, Settings).MenuItem2.PerformClick()
+               End Sub, Click("OK"))
+        RunProgram(Sub() Forms.MainScreen.MenuItem8.PerformClick())
+        Assert.Equal(message, Answered(1))
+        Assert.Equal(before, ReadText("settings.xml"))
+    End Sub
+
+    <Fact>
+    Sub SettingsLanguageChangesAfterARestart()
+        DefaultSettings()
+        Dim languages As String = Nothing
+        Answer(Sub(f)
+                   Dim screen As Settings = CType(f, Settings)
+                   languages = String.Join("|", screen.Lang.Items.Cast(Of Object).Select(Function(i) i.ToString).OrderBy(Function(t) t))
+                   screen.Lang.SelectedIndex = 1 - screen.Lang.SelectedIndex
+                   screen.MenuItem1.PerformClick()
+               End Sub, Click("OK"))
+        Dim menu As String = Nothing
+        RunProgram(Sub()
+                       Forms.MainScreen.MenuItem8.PerformClick()
+                       menu = Forms.MainScreen.MenuItem1.Text
+                   End Sub)
+        Assert.Equal("English|繁體中文", languages)
+        Assert.Equal("Settings: The language will change after the program restarts.", Answered(1))
+        Assert.Equal("Protection Log", menu)
+        Assert.Equal("zh-HK", XmlValues("settings.xml", "/settings/system/lang").Single)
+        RunProgram(Sub() menu = Forms.MainScreen.MenuItem1.Text)
+        Assert.Equal("防護記錄", menu)
+    End Sub
+
+    <Fact>
+    Sub SettingsShowsThePrivacyStatement()
+        DefaultSettings()
+        Answer(Sub(f)
+                   Press(CType(f, Settings).PrivacyStatementLabel)
+                   CType(f, Settings).MenuItem2.PerformClick()
+               End Sub, Click("OK"))
+        RunProgram(Sub() Forms.MainScreen.MenuItem8.PerformClick())
+        Assert.StartsWith("Privacy statement: Reports you send hold the reported number", Answered(1))
+    End Sub
+
+    <Theory>
+    <InlineData(False, "Validate Definition File: Validation OK.")>
+    <InlineData(True, "Validate Definition File: Validation failed, refer to errorlog.txt for details.")>
+    Sub SettingsValidatesTheDefinitionFile(ByVal broken As Boolean, ByVal result As String)
+        DefaultSettings()
+        Answer(Sub(f)
+                   If broken Then WriteFile("definition/HKG.xml", ReadText("definition/HKG.xml").Replace("<pn>25550101</pn>", "<pn>2555-0101</pn>"))
+                   Press(CType(f, Settings).XMLValidateLabel)
+                   CType(f, Settings).MenuItem2.PerformClick()
+               End Sub, Click("OK"), Click("OK"))
+        RunProgram(Sub() Forms.MainScreen.MenuItem8.PerformClick())
+        Assert.Equal(result, Answered(2))
+    End Sub
+
+    <Fact>
+    Sub SettingsTimesTheDefinitionLoad()
+        DefaultSettings()
+        Answer(Sub(f)
+                   Press(CType(f, Settings).DefFileSpeedTestLabel)
+                   CType(f, Settings).MenuItem2.PerformClick()
+               End Sub, Click("OK"))
+        RunProgram(Sub() Forms.MainScreen.MenuItem8.PerformClick())
+        Assert.Matches("^Load Definition File speed test: Time used to load Definition File\(ms\): [0-9.]+$", Answered(1))
+        Assert.False(current_test_loaddeffiletime)
+        Assert.Equal(4, definition_maindb_id.Length)
+    End Sub
+End Class
