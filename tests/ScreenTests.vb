@@ -1,5 +1,3 @@
-Imports System.Drawing
-
 ''' <summary>
 ''' The main screen, the welcome screen, About, Quit, the protection log and the database lookup,
 ''' from the program's start.
