@@ -11,7 +11,7 @@ Public Class SearchDBForm
     ''' </summary>
     Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
         If Not SearchMainDB.Checked And Not SearchRangeDB.Checked Then
-            MsgBox(rm.GetString("SelectAtLeastOneList"), MsgBoxStyle.Exclamation, Me.Text)
+            MsgBox(rm.GetString("SelectAtLeastOneList", ci), MsgBoxStyle.Exclamation, Me.Text)
         ElseIf CallEncyclopedia.Search(CallEncyclopedia.SearchMode.AdvancedSearech, CompanyName.Text, PhoneNumber.Text, CBool(SearchMainDB.CheckState), CBool(SearchRangeDB.CheckState), CBool(SearchWhiteMain.CheckState)) Then
             Me.Close()
         Else

@@ -179,7 +179,7 @@ Public Class ScreenTests
     End Sub
 
     ''' <summary>
-    ''' The lookup's caption, then each node of its tree, one per line.
+    ''' The lookup's caption, then each node of its tree, joined by bars.
     ''' </summary>
     Private Shared Function Shown(ByVal lookup As CallEncyclopedia) As String
         Dim lines As New List(Of String) From {lookup.DisplayingLabel.Text}
@@ -226,7 +226,7 @@ Public Class ScreenTests
         Dim seen As New List(Of String)
         Answer(Sub(f)
                    Dim lookup As CallEncyclopedia = CType(f, CallEncyclopedia)
-                   For Each list As MenuItem In lookup.MenuItem1.MenuItems(1).MenuItems
+                   For Each list As MenuItem In lookup.MenuItem4.MenuItems
                        list.PerformClick()
                        seen.Add(list.Text & ": " & Shown(lookup))
                    Next
@@ -244,7 +244,7 @@ Public Class ScreenTests
         DefaultSettings()
         Dim found As String = Nothing
         Answer(Sub(f)
-                   CType(f, CallEncyclopedia).MenuItem1.MenuItems(0).PerformClick()
+                   CType(f, CallEncyclopedia).MenuItem3.PerformClick()
                    found = Shown(CType(f, CallEncyclopedia))
                    f.Close()
                End Sub, _

@@ -111,8 +111,22 @@ Public Class SettingsScreenTests
         Assert.Equal("Settings: The language will change after the program restarts.", Answered(1))
         Assert.Equal("Protection Log", menu)
         Assert.Equal("zh-HK", XmlValues("settings.xml", "/settings/system/lang").Single)
-        RunProgram(Sub() menu = Forms.MainScreen.MenuItem1.Text)
+        Answer(Sub(f)
+                   CType(f, CallEncyclopedia).MenuItem3.PerformClick()
+                   f.Close()
+               End Sub, _
+               Sub(f)
+                   CType(f, SearchDBForm).SearchMainDB.Checked = False
+                   CType(f, SearchDBForm).SearchRangeDB.Checked = False
+                   CType(f, SearchDBForm).MenuItem4.PerformClick()
+                   f.Close()
+               End Sub, Click("OK"))
+        RunProgram(Sub()
+                       menu = Forms.MainScreen.MenuItem1.Text
+                       Forms.MainScreen.MenuItem3.PerformClick()
+                   End Sub)
         Assert.Equal("防護記錄", menu)
+        Assert.Equal("進階搜尋: 請選擇最少一個名單。", Answered(5))
     End Sub
 
     <Fact>
