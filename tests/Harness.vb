@@ -151,10 +151,8 @@ Friend Module Harness
                  starter.Dispose()
                  answerer.Dispose()
                  ' The process ends here on the phone; in the test process the screen's timer would run on.
-                 If screen IsNot Nothing Then
-                     screen.UpdateAniTimer.Stop()
-                     screen.Dispose()
-                 End If
+                 ' The next start's DropForms disposes the forms; the timer is not among them.
+                 If screen IsNot Nothing Then screen.UpdateAniTimer.Stop()
              End Sub)
         If failure Is Nothing AndAlso crash IsNot Nothing Then failure = New InvalidOperationException("the program failed", crash)
         crash = Nothing
