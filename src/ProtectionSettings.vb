@@ -2,7 +2,7 @@ Imports System.Xml
 
 Public Class ProtectionSettings
     ''' <summary>
-    ''' Set only by Back and never reset, so once set, this form instance will not save.
+    ''' Set by Back and cleared at each Load, so only the closing after Back skips saving.
     ''' </summary>
     Private dontsave As Boolean
 
@@ -18,6 +18,7 @@ Public Class ProtectionSettings
     End Sub
 
     Private Sub ProtectionSettings_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        dontsave = False
         Me.Text = rm.GetString("ProtectionSettings", ci)
         ProtectionDescLink.Text = rm.GetString("Desc", ci)
         ProtectionDesc.Text = rm.GetString("ProtectionSettingsDesc", ci)

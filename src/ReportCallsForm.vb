@@ -12,6 +12,7 @@ Public Class ReportCallsForm
     Friend Shadows Function ShowDialog(ByVal incomingmode As FormMode, ByVal edit_phonenumber As String, ByVal edit_companyname As String, ByVal edit_companycat As Integer, ByVal edit_callcat As Integer, ByVal edit_datetime As String) As DialogResult
         Dim tempCallCategory As Integer
         Dim tempCompanyCat As Integer
+        dontsave = False
         ' Clears both lists before filling them, so reusing the same form instance does not
         ' duplicate items.
         CompanyCat.Items.Clear()

@@ -124,6 +124,7 @@ Public Class Settings
     End Sub
 
     Private Sub Settings_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        dontsave = False
 
         Dim fi As IO.FileInfo
         Dim tempstr As String

@@ -22,6 +22,7 @@ Public Class UserBlacklistForm
     'Call it in your class before you call Form.Show().
     Public Sub LoadInfo(ByVal incomingmode As LoadMode, ByVal incomingid As String, ByVal edit_phonenumberstart As String, ByVal edit_phonenumberend As String, ByVal edit_rulename As String, ByVal edit_action As Integer)
         mode = incomingmode
+        dontsave = False
         If incomingmode = UserBlacklistForm.LoadMode.Edit Then
             RuleNameTextBox.Text = edit_rulename
             ' A String compared with Nothing in VB is also equal to "", so an empty end number

@@ -75,6 +75,60 @@ Public Class SettingsScreenTests
         Assert.Equal(2, Answered.Count)
     End Sub
 
+    <Fact>
+    Sub SaveAfterBackOrCancelSavesOnEachForm()
+        DefaultSettings()
+        Dim listed As New List(Of String)
+        Answer(Sub(f)
+                   CType(f, ReportCalls).MenuItem1.PerformClick()
+                   CType(f, ReportCalls).MenuItem1.PerformClick()
+                   listed.Add(CType(f, ReportCalls).TreeView1.Nodes.Count.ToString)
+                   CType(f, ReportCalls).MenuItem7.PerformClick()
+               End Sub, _
+               Sub(f) CType(f, ReportCallsForm).MenuItem2.PerformClick(), _
+               Sub(f)
+                   CType(f, ReportCallsForm).PhoneNumber.Text = "24445555"
+                   CType(f, ReportCallsForm).CompanyName.Text = "Survey Co"
+                   CType(f, ReportCallsForm).MenuItem1.PerformClick()
+               End Sub, _
+               Sub(f)
+                   CType(f, UserBlacklist).MenuItem3.PerformClick()
+                   CType(f, UserBlacklist).MenuItem3.PerformClick()
+                   listed.Add(CType(f, UserBlacklist).ListView1.Items.Count.ToString)
+                   CType(f, UserBlacklist).MenuItem2.PerformClick()
+               End Sub, _
+               Sub(f) CType(f, UserBlacklistForm).MenuItem2.PerformClick(), _
+               Sub(f)
+                   CType(f, UserBlacklistForm).RuleNameTextBox.Text = "New rule"
+                   CType(f, UserBlacklistForm).phonenumberstartTextBox.Text = "27770000"
+                   CType(f, UserBlacklistForm).ActionComboBox.SelectedIndex = 1
+                   CType(f, UserBlacklistForm).MenuItem1.PerformClick()
+               End Sub, _
+               Sub(f) CType(f, ProtectionSettings).MenuItem2.PerformClick(), _
+               Sub(f)
+                   CType(f, ProtectionSettings).InternBlacklistComboBox.SelectedIndex = 1
+                   CType(f, ProtectionSettings).MenuItem1.PerformClick()
+               End Sub, _
+               Sub(f) CType(f, Settings).MenuItem2.PerformClick(), _
+               Sub(f)
+                   CType(f, Settings).XAxis.Text = "20"
+                   CType(f, Settings).MenuItem1.PerformClick()
+               End Sub)
+        RunProgram(Sub()
+                       Forms.MainScreen.MenuItem10.PerformClick()
+                       Forms.MainScreen.MenuItem9.PerformClick()
+                       Forms.MainScreen.MenuItem7.PerformClick()
+                       Forms.MainScreen.MenuItem7.PerformClick()
+                       Forms.MainScreen.MenuItem8.PerformClick()
+                       Forms.MainScreen.MenuItem8.PerformClick()
+                   End Sub)
+        Assert.Equal({"1", "1"}, listed)
+        Assert.Equal({"24445555"}, XmlValues("submitqueue.xml", "//phonenumber"))
+        Assert.Equal({"27770000"}, XmlValues("userblacklist.xml", "//phonenumberstart"))
+        Assert.Equal("2", XmlValues("settings.xml", "/settings/protection/internblacklist").Single())
+        Assert.Equal("20", XmlValues("settings.xml", "/settings/general/*").ElementAt(2))
+    End Sub
+
     <Theory>
     <InlineData("0", "150", "Input Error: Please enter a valid X position.")>
     <InlineData("10", "top", "Input Error: Please enter a valid Y position.")>

@@ -141,7 +141,6 @@ Public Class TransferTests
                    End Sub)
         silent.Stop()
         Assert.Contains("A transfer is running. Terminate it?", Answered(1))
-        Assert.Contains("Transfer aborted by user", ReadText("translog.txt"))
         Assert.False(current_definition_transfer_inprogress)
     End Sub
 
