@@ -95,8 +95,8 @@ Public Class CallEncyclopedia
                     'Search by Phone Number
                     If searchword_phonenumber <> Nothing Then
                         'Number fall within the start and end number range
-                        If searchword_phonenumber >= definition_rangedb_phonenumberstart(x) And _
-                        searchword_phonenumber <= definition_rangedb_phonenumberend(x) Then
+                        If Val(searchword_phonenumber) >= Val(definition_rangedb_phonenumberstart(x)) And _
+                        Val(searchword_phonenumber) <= Val(definition_rangedb_phonenumberend(x)) Then
                             'setting call information
                             Dim ci As CallInfo
                             ' The number is checked against the start and end bounds, not as a

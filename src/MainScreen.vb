@@ -595,7 +595,8 @@ Public Class MainScreen
         End Try
         'Finished loading
         current_loading_definition = False
-        global_disable_firewall = False
+        ' Protection stays off when the user had turned it off.
+        global_disable_firewall = MenuItem17.Checked
         Me.Invoke(New MenuEnableDelegate(AddressOf setMenuEnable))
 
         'display the spend time on the load definition
@@ -987,6 +988,9 @@ Public Class MainScreen
                                 New Object() {rm.GetString("NoSubmit", ci)})
                 WriteLogFile(FILENAME_TRANSFERLOG, "Nothing to send, skip submission")
             Else
+                ' A sent record is deleted and the queue reloaded, so the next one moves up to its
+                ' index; a record that failed stays, and the next is found after it.
+                Dim next_record As Integer = 0
                 For x As Integer = LBound(submit_caller_datetime) To UBound(submit_caller_datetime)
                     'Submit
                     LoadDefinitionLabel.Invoke(New ChangeLabel(AddressOf SetLabelText),
@@ -995,17 +999,19 @@ Public Class MainScreen
                     'Submit Each record
                     If SubmitEachRecord(settings_definition_preferred_uploadserver, _
                             current_userid, _
-                            submit_caller_phonenumber(0), _
-                            submit_caller_callcat(0), _
-                            submit_caller_companycat(0), _
-                            submit_caller_companyname(0), _
-                            submit_caller_datetime(0)) Then
+                            submit_caller_phonenumber(next_record), _
+                            submit_caller_callcat(next_record), _
+                            submit_caller_companycat(next_record), _
+                            submit_caller_companyname(next_record), _
+                            submit_caller_datetime(next_record)) Then
 
                         LoadDefinitionLabel.Invoke(New ChangeLabel(AddressOf SetLabelText),
                                         New Object() {rm.GetString("SubmitSuccess", ci) & " " & x + 1 & "/" & submit_count})
 
                         WriteLogFile(FILENAME_TRANSFERLOG, "Delete entry from upload queue")
-                        DeleteSubmitQueue(submit_caller_datetime(0))
+                        DeleteSubmitQueue(submit_caller_datetime(next_record))
+                    Else
+                        next_record += 1
                     End If
                 Next
                 'Reload the submit data
@@ -1096,14 +1102,15 @@ Public Class MainScreen
         Try
             Dim submitserver As String = "http://" & submit_server & "/ucfsubmit.asp?app_key=YOUR_APP_KEY&"
             Dim submitquery As String = _
-                                "app_user=" & submit_userid & _
-                                "&newtelno=" & submit_phonenumber & _
+                                "app_user=" & System.Uri.EscapeDataString(submit_userid) & _
+                                "&newtelno=" & System.Uri.EscapeDataString(submit_phonenumber) & _
                                 "&newtype=" & submit_callcat & _
                                 "&newCallCat=" & submit_companycat & _
-                                "&newCompany=" & submit_companyname & _
-                                "&newDateTime=" & submit_datetime.ToString("yyyy-MM-dd HH:mm:ss")
+                                "&newCompany=" & System.Uri.EscapeDataString(submit_companyname) & _
+                                "&newDateTime=" & System.Uri.EscapeDataString(submit_datetime.ToString("yyyy-MM-dd HH:mm:ss"))
             Dim submitstring As String
-            submitstring = System.Uri.EscapeUriString(submitserver & submitquery)
+            ' Each value is escaped on its own, so an & or # in a name stays part of that name.
+            submitstring = submitserver & submitquery
 
             WriteLogFile(FILENAME_TRANSFERLOG, "Send to server " & submit_server & ": " & submitquery)
 
@@ -1113,7 +1120,7 @@ Public Class MainScreen
             req = CType(Net.WebRequest.Create(submitstring), Net.HttpWebRequest)
             res = CType(req.GetResponse, Net.HttpWebResponse)
 
-            If res.StatusCode = System.Net.HttpStatusCode.OK Or System.Net.HttpStatusCode.Accepted Then
+            If res.StatusCode = System.Net.HttpStatusCode.OK Or res.StatusCode = System.Net.HttpStatusCode.Accepted Then
                 WriteLogFile(FILENAME_TRANSFERLOG, "Transfer sucessed, response code " & CStr(res.StatusCode) & " - " & res.StatusDescription)
                 res.Close()
                 Return True
@@ -1176,14 +1183,15 @@ Public Class MainScreen
                 If Not Directory.Exists(FILENAME_DEFINITION_TEMPFOLDER) Then
                     Directory.CreateDirectory(FILENAME_DEFINITION_TEMPFOLDER)
                 End If
-                FileStream = New FileStream(FILENAME_DEFINITION_TEMPFOLDER & "\" & settings_definition_currentregion.ToLower & ".zip", FileMode.OpenOrCreate, FileAccess.Write)
+                FileStream = New FileStream(FILENAME_DEFINITION_TEMPFOLDER & "\" & settings_definition_currentregion.ToLower & ".zip", FileMode.Create, FileAccess.Write)
 
                 Do
                     bytesread = rs.Read(rb, 0, 256)
                     FileStream.Write(rb, 0, bytesread)
 
                     bytesdownload += bytesread
-                    If CInt(bytesdownload / 1024) Mod CInt(filelength / 1024 / 10) = 0 Then
+                    ' At least 1, for a download under about 5 KB or one with no length.
+                    If CInt(bytesdownload / 1024) Mod Math.Max(1, CInt(filelength / 1024 / 10)) = 0 Then
                         Me.Invoke(New ChangeProgressBar(AddressOf SetProgressBarValue),
                                             New Object() {CInt(bytesdownload / 1024),
                                                           CInt(filelength / 1024),

@@ -105,11 +105,11 @@ Public Class ProtectionLog
             End With
         End If
 
+        Dim i As Integer
         Try
             Dim current_record As XmlNode
             Dim protectionlog_records As XmlNodeList
             Dim xmldoc As New XmlDocument()
-            Dim i As Integer
             xmldoc.Load(FILENAME_PROTECTIONLOG)
             protectionlog_records = xmldoc.SelectNodes("/protectionlog/record")
             i = 0
@@ -117,8 +117,8 @@ Public Class ProtectionLog
                 ReDim Preserve protectionlog_datetime(i)
                 ReDim Preserve protectionlog_phonenumber(i)
                 ReDim Preserve protectionlog_actiontaken(i)
-                ' A missing attribute or child element throws here. Reading then stops, and the
-                ' earlier records are kept.
+                ' A missing attribute or child element throws here. Reading then stops, the earlier
+                ' records are kept and the slot grown for this one is dropped.
                 protectionlog_datetime(i) = CType(current_record.Attributes.GetNamedItem("datetime").Value, Date)
                 protectionlog_phonenumber(i) = current_record.SelectSingleNode("phonenumber").InnerText
                 protectionlog_actiontaken(i) = CInt(current_record.SelectSingleNode("actiontaken").InnerText)
@@ -126,6 +126,9 @@ Public Class ProtectionLog
             Next
         Catch ex As Exception
             WriteLogFile(FILENAME_ERRORLOG, "protectionlog.xml read error, details:" & ControlChars.NewLine & ex.ToString())
+            ReDim Preserve protectionlog_datetime(i - 1)
+            ReDim Preserve protectionlog_phonenumber(i - 1)
+            ReDim Preserve protectionlog_actiontaken(i - 1)
         End Try
 
     End Sub
@@ -177,12 +180,12 @@ Public Class ProtectionLog
                 Dim k As Integer
                 For k = LBound(userblacklist_id) To UBound(userblacklist_id)
                     ' An empty end number makes the entry a single number. The range is inclusive.
-                    Dim blacklist_startnumber As Decimal = CInt(userblacklist_phonenumberstart(k))
+                    Dim blacklist_startnumber As Decimal = CDec(userblacklist_phonenumberstart(k))
                     Dim blacklist_endnumber As Decimal
                     If (userblacklist_phonenumberend(k) = vbNullString) Then
-                        blacklist_endnumber = CInt(userblacklist_phonenumberstart(k))
+                        blacklist_endnumber = CDec(userblacklist_phonenumberstart(k))
                     Else
-                        blacklist_endnumber = CInt(userblacklist_phonenumberend(k))
+                        blacklist_endnumber = CDec(userblacklist_phonenumberend(k))
                     End If
                     Dim current_phonenumber As Decimal
                     ' Only the trailing digits of the logged number, as many as the start number
@@ -190,9 +193,10 @@ Public Class ProtectionLog
                     ' 456789.
                     If (protectionlog_phonenumber(n).Length > userblacklist_phonenumberstart(k).Length) Then
                         Dim substring_location As Integer = protectionlog_phonenumber(n).Length - userblacklist_phonenumberstart(k).Length
-                        current_phonenumber = CInt(protectionlog_phonenumber(n).Substring(substring_location, protectionlog_phonenumber(n).Length - substring_location))
+                        current_phonenumber = CDec(protectionlog_phonenumber(n).Substring(substring_location, protectionlog_phonenumber(n).Length - substring_location))
                     Else
-                        current_phonenumber = CInt(protectionlog_phonenumber(n))
+                        ' Val gives 0 for a record with no number, which no rule's start reaches.
+                        current_phonenumber = Val(protectionlog_phonenumber(n))
                     End If
                     If (current_phonenumber >= blacklist_startnumber AndAlso current_phonenumber <= blacklist_endnumber) Then
                         ' The first matching blacklist entry wins, and the directory search is

@@ -83,6 +83,13 @@ Public Class ReportCallsForm
                 Exit Sub
             End If
 
+            ' A category the lists do not hold leaves its combo with no selection.
+            If CompanyCat.SelectedItem Is Nothing Or CallCat.SelectedItem Is Nothing Then
+                MsgBox(rm.GetString("SelectCategory", ci), MsgBoxStyle.Exclamation, Me.Text)
+                e.Cancel = True
+                Exit Sub
+            End If
+
             ' Takes the day from CallDate and the time from CallTime. The milliseconds are
             ' dropped, so the value matches the key format written to the queue.
             Dim dt As Date = New Date(CallDate.Value.Year, CallDate.Value.Month, _
@@ -118,7 +125,8 @@ Public Class ReportCallsForm
             myNode.SelectSingleNode("companyname").InnerText = write_companyname
             myNode.SelectSingleNode("companycat").InnerText = write_companycat
             myNode.SelectSingleNode("callcat").InnerText = write_callcat
-        ElseIf incoming_mode = FormMode.Add Or FormMode.Import Then
+        ElseIf incoming_mode = FormMode.Add Or (incoming_mode = FormMode.Import AndAlso Not CheckSubmitQueue(write_phonenumber, incoming_datetime)) Then
+            ' An imported call already queued under its time is not queued again.
             myNode = myDoc.SelectSingleNode("/submitqueue")
             Dim myRecordPhoneNumber As XmlElement
             Dim myRecordCompanyName As XmlElement

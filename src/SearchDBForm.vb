@@ -10,7 +10,7 @@ Public Class SearchDBForm
     ''' Checked or Indeterminate.
     ''' </summary>
     Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
-        If Not SearchMainDB.Checked And Not SearchRangeDB.Checked Then
+        If Not SearchMainDB.Checked And Not SearchRangeDB.Checked And Not SearchWhiteMain.Checked Then
             MsgBox(rm.GetString("SelectAtLeastOneList", ci), MsgBoxStyle.Exclamation, Me.Text)
         ElseIf CallEncyclopedia.Search(CallEncyclopedia.SearchMode.AdvancedSearech, CompanyName.Text, PhoneNumber.Text, CBool(SearchMainDB.CheckState), CBool(SearchRangeDB.CheckState), CBool(SearchWhiteMain.CheckState)) Then
             Me.Close()

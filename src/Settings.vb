@@ -69,7 +69,8 @@ Public Class Settings
 
                 NodeList = DOMDoc.SelectNodes("/settings/system")
                 For Each Node In NodeList
-                    Node.SelectSingleNode("lang").InnerText = CType(Lang.SelectedItem, ValueDescriptionPair).Value
+                    ' With no language file matching the stored language, none is selected and it stays.
+                    Node.SelectSingleNode("lang").InnerText = If(Lang.SelectedItem Is Nothing, settings_system_lang, CType(Lang.SelectedItem, ValueDescriptionPair).Value)
                 Next
 
                 ' Each global is set just before its node is written. If a child node is absent,
@@ -115,9 +116,9 @@ Public Class Settings
 
         End If
 
-        ' This runs whether or not the settings were saved, comparing the selection to the
-        ' language loaded at startup.
-        If Not settings_system_lang = CType(Lang.SelectedItem, ValueDescriptionPair).Value Then
+        ' This runs only when the settings were saved, comparing the selection to the language
+        ' loaded at startup.
+        If dontsave = False AndAlso Lang.SelectedItem IsNot Nothing AndAlso Not settings_system_lang = CType(Lang.SelectedItem, ValueDescriptionPair).Value Then
             MsgBox(rm.GetString("LangChanged", ci), MsgBoxStyle.Exclamation, Me.Text)
         End If
 

@@ -208,6 +208,7 @@ Public Class UserBlacklistForm
             ' name.
             phonenumberstartTextBox.Text = FilterPhoneNumber(choosecontact1.SelectedPropertyValue)
         End If
+        choosecontact1.Dispose()
     End Sub
 
     Private Sub GroupNumber_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles GroupNumberCheckbox.CheckStateChanged

@@ -267,6 +267,7 @@ Module mainmodule
         g = Graphics.FromImage(dest_bm)
         g.DrawImage(source_bm, New Rectangle(0, 0, width, height), New Rectangle(0, 0, source_bm.Width, source_bm.Height), GraphicsUnit.Pixel)
         g.Dispose()
+        source_bm.Dispose()
         Return dest_bm
     End Function
 
@@ -277,7 +278,7 @@ Module mainmodule
         Dim result As String
 
         If phonenumber.Length > 20 Then
-            inputtext = phonenumber.Substring(0, 19)
+            inputtext = phonenumber.Substring(0, 20)
         Else
             inputtext = phonenumber
         End If
@@ -322,20 +323,19 @@ SkipLoop:
             ' Writes back into the stored array, so a rule without an end afterwards matches
             ' exactly its start number.
             If userblacklist_phonenumberend(z) = Nothing Then userblacklist_phonenumberend(z) = userblacklist_phonenumberstart(z)
-            Dim m1 As Decimal = CType(userblacklist_phonenumberstart(z), Integer)
+            Dim m1 As Decimal = CType(userblacklist_phonenumberstart(z), Decimal)
             Dim m2 As Decimal
             If userblacklist_phonenumberend(z) = Nothing Then
                 m2 = m1
             Else
-                m2 = CType(userblacklist_phonenumberend(z), Integer)
+                m2 = CType(userblacklist_phonenumberend(z), Decimal)
             End If
             ' Compares the caller's trailing digits, as many as the rule's start has. Example:
             ' start 5550100 and end 5550199 match 15550123, whose last seven digits are 5550123.
-            ' Values beyond Integer.MaxValue (2147483647) throw OverflowException.
             If check_phonenumber.Length >= CType(userblacklist_phonenumberstart(z).Length, Integer) Then
                 ' The rule's start decides how many digits are taken, so its start and end are
                 ' expected to be equally long.
-                Dim m3 As Decimal = CType(check_phonenumber.Substring(check_phonenumber.Length - userblacklist_phonenumberstart(z).Length), Integer)
+                Dim m3 As Decimal = CType(check_phonenumber.Substring(check_phonenumber.Length - userblacklist_phonenumberstart(z).Length), Decimal)
                 If m3 >= m1 AndAlso m3 <= m2 Then
                     Return True
                 End If
@@ -364,16 +364,16 @@ SkipLoop:
         Dim n1 As Decimal
         Dim n2 As Decimal
         For i As Integer = LBound(definition_rangedb_id) To UBound(definition_rangedb_id)
-            n1 = CType(definition_rangedb_phonenumberstart(i), Integer)
-            n2 = CType(definition_rangedb_phonenumberend(i), Integer)
+            n1 = CType(definition_rangedb_phonenumberstart(i), Decimal)
+            n2 = CType(definition_rangedb_phonenumberend(i), Decimal)
             ' A caller no longer than the range start is compared whole, with no digits dropped.
             If check_phonenumber.Length > definition_rangedb_phonenumberstart(i).Length Then
                 tempstr = check_phonenumber.Length - definition_rangedb_phonenumberstart(i).Length
                 ' Takes the last digits matching the length of the range start, then tests them
                 ' against start and end inclusive.
-                p = CType(check_phonenumber.Substring(tempstr, check_phonenumber.Length - tempstr), Integer)
+                p = CType(check_phonenumber.Substring(tempstr, check_phonenumber.Length - tempstr), Decimal)
             Else
-                p = CType(check_phonenumber, Integer)
+                p = CType(check_phonenumber, Decimal)
             End If
             If p >= n1 AndAlso p <= n2 Then
                 Return True

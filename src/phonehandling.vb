@@ -35,9 +35,8 @@ Module phonehandling
             period = Now.Subtract(settings_definition_lastupdate).TotalHours
 
             'Determine if the current network is approriate for auto sync
-            If settings_autoupdate_lowbatteryupdate = True Then
-                condition_met = True
-            ElseIf SystemState.PowerBatteryState <> BatteryState.Low AndAlso SystemState.PowerBatteryState <> BatteryState.Critical Then
+            ' The low-battery setting lifts only the battery condition; the network one still holds.
+            If settings_autoupdate_lowbatteryupdate = True OrElse (SystemState.PowerBatteryState <> BatteryState.Low AndAlso SystemState.PowerBatteryState <> BatteryState.Critical) Then
                 If SystemState.ActiveSyncStatus = ActiveSyncStatus.Synchronizing OrElse SystemState.WiFiStateConnected = True Then
                     condition_met = True
                 ElseIf settings_autoupdate_usedataplan = True Then
@@ -83,6 +82,9 @@ Module phonehandling
     Public Sub ChangeOccurred(ByVal sender As Object, ByVal args As ChangeEventArgs)
 
         If SystemState.PhoneIncomingCall = True Then
+            ' A call is handled once, though other notifications, such as a ring tone change,
+            ' arrive while it still rings.
+            If current_handlecall_incoming = True Then Exit Sub
             current_handlecall_incoming = True
             ' Benchmark mode runs the full check even when the firewall is disabled.
             If global_disable_firewall = False Or current_benchmark_mode = True Then
@@ -126,13 +128,13 @@ Module phonehandling
 
                     'User defined blacklist
                     For j = LBound(userblacklist_id) To UBound(userblacklist_id)
-                        blacklist_from = CInt(userblacklist_phonenumberstart(j))
+                        blacklist_from = CDec(userblacklist_phonenumberstart(j))
                         ' A string compared with Nothing is also true when it is empty, so an
                         ' empty end turns the rule into a single number.
                         If userblacklist_phonenumberend(j) = Nothing Then
-                            blacklist_to = CInt(userblacklist_phonenumberstart(j))
+                            blacklist_to = CDec(userblacklist_phonenumberstart(j))
                         Else
-                            blacklist_to = CInt(userblacklist_phonenumberend(j))
+                            blacklist_to = CDec(userblacklist_phonenumberend(j))
                         End If
 
                         ' Only the trailing digits are compared, as many as the rule's start
@@ -141,9 +143,9 @@ Module phonehandling
                         ' conversion.
                         If caller.Length > userblacklist_phonenumberstart(j).Length Then
                             length = caller.Length - userblacklist_phonenumberstart(j).Length
-                            callerid_value = CInt(caller.Substring(length, caller.Length - length))
+                            callerid_value = CDec(caller.Substring(length, caller.Length - length))
                         Else
-                            callerid_value = CInt(caller)
+                            callerid_value = CDec(caller)
                         End If
                         If callerid_value >= blacklist_from Then
                             If callerid_value <= blacklist_to Then
@@ -196,9 +198,9 @@ Module phonehandling
                             current_callinfo.Type = CallType.InternBlacklist
                             If caller.Length > internblacklist_phonenumber(j).Length Then
                                 length = caller.Length - internblacklist_phonenumber(j).Length
-                                current_callinfo.CallerID = CInt(caller.Substring(length, caller.Length - length))
+                                current_callinfo.CallerID = CDec(caller.Substring(length, caller.Length - length))
                             Else
-                                current_callinfo.CallerID = CInt(caller)
+                                current_callinfo.CallerID = CDec(caller)
                             End If
                             current_callinfo.CompanyName = internblacklist_companyname(j)
                             current_callinfo.Action = settings_protection_internblacklist
@@ -220,9 +222,9 @@ Module phonehandling
                             current_callinfo.Type = CallType.WhiteMain
                             If caller.Length > definition_whitemain_phonenumber(j).Length Then
                                 length = caller.Length - definition_whitemain_phonenumber(j).Length
-                                current_callinfo.CallerID = CInt(caller.Substring(length, caller.Length - length))
+                                current_callinfo.CallerID = CDec(caller.Substring(length, caller.Length - length))
                             Else
-                                current_callinfo.CallerID = CInt(caller)
+                                current_callinfo.CallerID = CDec(caller)
                             End If
                             current_callinfo.CallerID = caller
                             current_callinfo.CompanyName = definition_whitemain_companyname(j)
@@ -246,9 +248,9 @@ Module phonehandling
                             current_callinfo.Type = CallType.MainDB
                             If caller.Length > definition_maindb_phonenumber(j).Length Then
                                 length = caller.Length - definition_maindb_phonenumber(j).Length
-                                current_callinfo.CallerID = CInt(caller.Substring(length, caller.Length - length))
+                                current_callinfo.CallerID = CDec(caller.Substring(length, caller.Length - length))
                             Else
-                                current_callinfo.CallerID = CInt(caller)
+                                current_callinfo.CallerID = CDec(caller)
                             End If
                             current_callinfo.CompanyName = definition_maindb_companyname(j)
                             current_callinfo.ID = definition_maindb_id(j)
@@ -270,15 +272,15 @@ Module phonehandling
                     For j = LBound(definition_rangedb_id) To UBound(definition_rangedb_id)
                         ' Range rules use the same trailing-digit comparison as the user
                         ' blacklist. Both ends are inclusive.
-                        rangedb_from = CInt(definition_rangedb_phonenumberstart(j))
-                        rangedb_to = CInt(definition_rangedb_phonenumberend(j))
+                        rangedb_from = CDec(definition_rangedb_phonenumberstart(j))
+                        rangedb_to = CDec(definition_rangedb_phonenumberend(j))
 
 
                         If caller.Length > definition_rangedb_phonenumberstart(j).Length Then
                             length = caller.Length - definition_rangedb_phonenumberstart(j).Length
-                            callerid_value1 = CInt(caller.Substring(length, caller.Length - length))
+                            callerid_value1 = CDec(caller.Substring(length, caller.Length - length))
                         Else
-                            callerid_value1 = CInt(caller)
+                            callerid_value1 = CDec(caller)
                         End If
                         If callerid_value1 >= rangedb_from Then
                             If callerid_value1 <= rangedb_to Then

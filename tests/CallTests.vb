@@ -7,8 +7,9 @@ Public Class CallTests
     Private Const Contacts As String = "contact=Alice Chan|9123-4567"
 
     ''' <summary>
-    ''' Default settings with a user blacklist range rule (hang up) and single-number rule (alert),
-    ''' one intern blacklist entry, and actions that tell the lists apart.
+    ''' Default settings with a user blacklist range rule (hang up) and single-number rules (alert;
+    ''' hang up for a ten-digit one), intern blacklist entries, a ten-digit range in the database, and
+    ''' actions that tell the lists apart.
     ''' </summary>
     Private Sub ScreeningSetup()
         DefaultSettings()
@@ -21,9 +22,12 @@ Public Class CallTests
         EditSetting("general/autoreport", "True")
         File.WriteAllText(Path.Combine(Folder, "userblacklist.xml"), _
             "<blacklist><record id=""r1""><phonenumberstart>30020000</phonenumberstart><phonenumberend>30020099</phonenumberend><rulename>Range rule</rulename><action>2</action></record>" & _
-            "<record id=""r2""><phonenumberstart>61234567</phonenumberstart><phonenumberend></phonenumberend><rulename>Single rule</rulename><action>1</action></record></blacklist>")
+            "<record id=""r2""><phonenumberstart>61234567</phonenumberstart><phonenumberend></phonenumberend><rulename>Single rule</rulename><action>1</action></record>" & _
+            "<record id=""r3""><phonenumberstart>3123456789</phonenumberstart><phonenumberend></phonenumberend><rulename>Long rule</rulename><action>2</action></record></blacklist>")
         File.WriteAllText(Path.Combine(Folder, "internblacklist.xml"), _
-            "<internblacklist><record><phonenumber>27778888</phonenumber><companyname>Reported Co</companyname></record></internblacklist>")
+            "<internblacklist><record><phonenumber>27778888</phonenumber><companyname>Reported Co</companyname></record>" & _
+            "<record><phonenumber>2987654321</phonenumber><companyname>Long Co</companyname></record></internblacklist>")
+        WriteFile("definition/HKG.xml", ReadText("definition/HKG.xml").Replace("</rd>", "<rc id=""RD0003""><pns>3987600000</pns><pne>3987699999</pne><cn>Long range</cn></rc></rd>"))
         Phone(Contacts, "incomingcall=False")
     End Sub
 
@@ -33,6 +37,9 @@ Public Class CallTests
 
     <Theory>
     <InlineData("85230020055", "key 115", "30020055", "2", "")>
+    <InlineData("3123456789", "key 115", "3123456789", "2", "")>
+    <InlineData("2987654321", "key 115", "2987654321", "2", "94")>
+    <InlineData("3987654321", "key 114 down,key 114 up,key 115", "3987654321", "3", "94")>
     <InlineData("61234567", "User Blacklist|Single rule", "61234567", "1", "")>
     <InlineData("85227778888", "key 115", "27778888", "2", "94")>
     <InlineData("91234567", "Contact|Alice Chan", "", "", "")>
@@ -220,24 +227,27 @@ Public Class CallTests
     <InlineData("30015555", True)>
     <InlineData("3001555", False)>
     <InlineData("99998888", False)>
+    <InlineData("3123456789", True)>
+    <InlineData("3987654321", True)>
     Sub CheckAllListMatchesSuffixesTrailingDigitRangesAndSingleNumbers(ByVal number As String, ByVal listed As Boolean)
         FreshStart()
         internblacklist_phonenumber = {"27778888"}
-        userblacklist_id = {"a", "b"}
-        userblacklist_phonenumberstart = {"5550100", "6660000"}
-        userblacklist_phonenumberend = {"5550199", ""}
+        userblacklist_id = {"a", "b", "c"}
+        userblacklist_phonenumberstart = {"5550100", "6660000", "3123456789"}
+        userblacklist_phonenumberend = {"5550199", "", ""}
         definition_maindb_id = {"BL1"}
         definition_maindb_phonenumber = {"25550101"}
-        definition_rangedb_id = {"RD1"}
-        definition_rangedb_phonenumberstart = {"30010000"}
-        definition_rangedb_phonenumberend = {"30019999"}
+        definition_rangedb_id = {"RD1", "RD2"}
+        definition_rangedb_phonenumberstart = {"30010000", "3987600000"}
+        definition_rangedb_phonenumberend = {"30019999", "3987699999"}
         Assert.Equal(listed, CheckAllList(number))
     End Sub
 
     <Theory>
     <InlineData("wifi=True", "", True)>
     <InlineData("wifi=True,battery=Low", "", False)>
-    <InlineData("battery=Critical", "lowbatteryupdate", True)>
+    <InlineData("wifi=True,battery=Critical", "lowbatteryupdate", True)>
+    <InlineData("roaming=True,battery=Low", "lowbatteryupdate,usedataplan", False)>
     <InlineData("roaming=True", "usedataplan", False)>
     <InlineData("roaming=True", "usedataplan,useroamingdata", True)>
     <InlineData("sync=True", "", True)>

@@ -33,6 +33,7 @@ Friend Module Harness
         Answered.Clear()
         current_unread_blocked_calls_count = 0
         current_benchmark_mode = False
+        current_handlecall_incoming = False
         current_definition_transfer_inprogress = False
     End Sub
 

@@ -42,20 +42,23 @@ Public Class ListScreenTests
         Assert.Equal({"99990000"}, XmlValues("internblacklist.xml", "//phonenumber"))
     End Sub
 
-    <Fact>
-    Sub ReportJunkCallsRefusesAZeroNumber()
+    <Theory>
+    <InlineData("0", False, "Please enter a valid phone number.")>
+    <InlineData("99990000", True, "Please choose a business nature and a call category.")>
+    Sub ReportJunkCallsRefusesAZeroNumberOrACategoryTheListsLack(ByVal number As String, ByVal lackUnspecified As Boolean, ByVal message As String)
         DefaultSettings()
+        If lackUnspecified Then WriteFile("definition/HKG.xml", ReadText("definition/HKG.xml").Replace("<record id=""91"">", "<record id=""92"">"))
         Answer(Sub(f)
                    CType(f, ReportCalls).MenuItem1.PerformClick()
                    CType(f, ReportCalls).MenuItem7.PerformClick()
                End Sub, _
                Sub(f)
-                   CType(f, ReportCallsForm).PhoneNumber.Text = "0"
+                   CType(f, ReportCallsForm).PhoneNumber.Text = number
                    CType(f, ReportCallsForm).MenuItem1.PerformClick()
                    CType(f, ReportCallsForm).MenuItem2.PerformClick()
                End Sub, Click("OK"))
         RunProgram(Sub() Forms.MainScreen.MenuItem10.PerformClick())
-        Assert.Equal("Report Junk Calls: Please enter a valid phone number.", Answered(2))
+        Assert.Equal("Report Junk Calls: " & message, Answered(2))
         Assert.Empty(XmlValues("submitqueue.xml", "//record"))
     End Sub
 

@@ -159,9 +159,11 @@ Public Class ScreenTests
     <InlineData("30020055", "User Blacklist")>
     <InlineData("25550101", "Database Lookup|ID: BL0001")>
     <InlineData("99998888", "Protection Log: Record not found")>
+    <InlineData("3123456789", "User Blacklist")>
+    <InlineData("", "Protection Log: Record not found")>
     Sub ProtectionLogLookupOpensTheListThatHoldsTheNumber(ByVal number As String, ByVal opened As String)
         DefaultSettings()
-        WriteFile("userblacklist.xml", Rules)
+        WriteFile("userblacklist.xml", Rules.Replace("</blacklist>", "<record id=""r3""><phonenumberstart>3123456789</phonenumberstart><phonenumberend></phonenumberend><rulename>Long rule</rulename><action>2</action></record></blacklist>"))
         WriteLog(Today, number, Today.AddSeconds(1), "27770000")
         Dim shown As String = Nothing
         Answer(Sub(f)
@@ -254,14 +256,20 @@ Public Class ScreenTests
                    search.SearchRangeDB.Checked = False
                    search.SearchWhiteMain.Checked = False
                    search.MenuItem4.PerformClick()
+                   search.SearchRangeDB.Checked = True
+                   search.PhoneNumber.Text = "300155"
+                   search.MenuItem4.PerformClick()
+                   search.SearchRangeDB.Checked = False
+                   search.PhoneNumber.Text = ""
                    search.SearchMainDB.Checked = True
                    search.CompanyName.Text = "Nobody"
                    search.MenuItem4.PerformClick()
                    search.CompanyName.Text = "Harbour"
                    search.MenuItem4.PerformClick()
-               End Sub, Click("OK"), Click("OK"))
+               End Sub, Click("OK"), Click("OK"), Click("OK"))
         RunProgram(Sub() Forms.MainScreen.MenuItem3.PerformClick())
-        Assert.Equal({"Advanced Search: Please select at least one list.", "Advanced Search: Record not found"}, Answered.Skip(2).Take(2))
+        ' A number shorter than the range bounds is not within them.
+        Assert.Equal({"Advanced Search: Please select at least one list.", "Advanced Search: Record not found", "Advanced Search: Record not found"}, Answered.Skip(2).Take(3))
         Assert.Equal("Record 1 of 1|ID: BL0002|Phone number: 25550102|Claimed identity: Harbour Telecom Sales", found)
     End Sub
 End Class

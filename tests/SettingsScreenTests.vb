@@ -172,6 +172,7 @@ Public Class SettingsScreenTests
                Sub(f)
                    CType(f, SearchDBForm).SearchMainDB.Checked = False
                    CType(f, SearchDBForm).SearchRangeDB.Checked = False
+                   CType(f, SearchDBForm).SearchWhiteMain.Checked = False
                    CType(f, SearchDBForm).MenuItem4.PerformClick()
                    f.Close()
                End Sub, Click("OK"))
@@ -181,6 +182,21 @@ Public Class SettingsScreenTests
                    End Sub)
         Assert.Equal("防護記錄", menu)
         Assert.Equal("進階搜尋: 請選擇最少一個名單。", Answered(5))
+    End Sub
+
+    <Fact>
+    Sub SettingsSaveKeepsAStoredLanguageThatHasNoFile()
+        DefaultSettings()
+        EditSetting("system/lang", "fr")
+        Answer(Sub(f)
+                   CType(f, Settings).XAxis.Text = "20"
+                   CType(f, Settings).MenuItem1.PerformClick()
+               End Sub)
+        RunProgram(Sub() Forms.MainScreen.MenuItem8.PerformClick())
+        Assert.Equal("fr", XmlValues("settings.xml", "/settings/system/lang").Single)
+        Assert.Equal("20", XmlValues("settings.xml", "/settings/general/*").ElementAt(2))
+        ' The Settings form and the Quit box: no message about the language or the file.
+        Assert.Equal(2, Answered.Count)
     End Sub
 
     <Fact>

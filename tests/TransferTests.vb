@@ -33,8 +33,8 @@ Public Class TransferTests
     End Function
 
     ''' <summary>
-    ''' A definition large enough to download (its zip is well over 5 KB), with the given main
-    ''' blacklist number and, when broken, a number that the schema refuses.
+    ''' A definition of some thousand records, with the given main blacklist number and, when
+    ''' broken, a number that the schema refuses.
     ''' </summary>
     Private Sub ServeDefinition(ByVal update As String, ByVal listed As String, Optional ByVal broken As Boolean = False)
         Dim random As New Random(7)
@@ -70,6 +70,7 @@ Public Class TransferTests
     <Fact>
     Sub SendDeliversEachQueuedReportAndEmptiesTheQueue()
         Queue("23456789", "34567890")
+        WriteFile("submitqueue.xml", ReadText("submitqueue.xml").Replace("Caller 34567890", "Tom &amp; Jerry #2"))
         RunProgram(Sub()
                        Assert.Equal("(2)", Forms.MainScreen.NotSendCount.Text)
                        SendReceive()
@@ -78,8 +79,37 @@ Public Class TransferTests
         Dim reports() As String = File.ReadAllLines(Path.Combine(data, "reports.txt"))
         Assert.Equal(2, reports.Length)
         Assert.Contains("app_user=" & ReadDeviceIDtoUserID() & "&newtelno=23456789&newtype=9&newCallCat=91&newCompany=Caller 23456789&newDateTime=2026-12-01 10:00:01", reports(0))
-        Assert.Contains("newtelno=34567890", reports(1))
+        Assert.Contains("newtelno=34567890&newtype=9&newCallCat=91&newCompany=Tom & Jerry #2&newDateTime=2026-12-01 10:00:02", reports(1))
         Assert.Empty(XmlValues("submitqueue.xml", "//record"))
+    End Sub
+
+    <Fact>
+    Sub SendKeepsARefusedReportAndSendsTheNext()
+        ' A report server of the test's own that refuses the first number's report.
+        Dim tried As New List(Of String)
+        Dim refusing As New HttpListener
+        Dim refusingPort As Integer = FreePort()
+        refusing.Prefixes.Add("http://127.0.0.1:" & refusingPort & "/")
+        refusing.Start()
+        Dim serving As New Threading.Thread(Sub()
+                                                Try
+                                                    While True
+                                                        Dim context As HttpListenerContext = refusing.GetContext()
+                                                        tried.Add(context.Request.QueryString("newtelno"))
+                                                        context.Response.StatusCode = If(tried.Last = "23456789", 500, 200)
+                                                        context.Response.Close()
+                                                    End While
+                                                Catch ex As HttpListenerException
+                                                Catch ex As ObjectDisposedException
+                                                End Try
+                                            End Sub) With {.IsBackground = True}
+        serving.Start()
+        EditSetting("definition/preferreduploadserver", "127.0.0.1:" & refusingPort)
+        Queue("23456789", "34567890")
+        RunProgram(Sub() SendReceive())
+        refusing.Close()
+        Assert.Equal({"23456789", "34567890"}, tried)
+        Assert.Equal({"23456789"}, XmlValues("submitqueue.xml", "//phonenumber"))
     End Sub
 
     <Fact>
@@ -89,8 +119,11 @@ Public Class TransferTests
             "<internblacklist><record><phonenumber>20001234</phonenumber><companyname>A</companyname></record>" & _
             "<record><phonenumber>27778888</phonenumber><companyname>B</companyname></record></internblacklist>")
         RunProgram(Sub()
+                       Forms.MainScreen.MenuItem17.PerformClick()
                        SendReceive()
                        Assert.Equal("Database version 2026-12-10", Forms.MainScreen.LoadDefinitionLabel.Text)
+                       ' Protection turned off stays off after the new database loads.
+                       Assert.True(global_disable_firewall)
                        Assert.True(Forms.CallEncyclopedia.Search(CallEncyclopedia.SearchMode.AdvancedSearech, Nothing, "20001234", True, False, False))
                        SendReceive()
                    End Sub)
