@@ -123,7 +123,7 @@ Public Class MainScreen
         UpdatePictureBox.Image = ResizeImageInScale(UpdatePictureBox.Image, UpdatePictureBox.Image.Width, UpdatePictureBox.Image.Height)
 
 
-        Dim age As Integer = CInt(Microsoft.VisualBasic.DateAndTime.Now.Subtract(current_unread_blocked_calls_datetime).TotalDays)
+        Dim age As Integer = CInt(Microsoft.VisualBasic.DateAndTime.Now.Date.Subtract(current_unread_blocked_calls_datetime.Date).TotalDays)
 
         'Set the DisplayPanel according to the data collected. 每秒鐘更新畫面後資料用此方式的判斷謹式繁複
         If current_loading_definition = True Then
@@ -881,7 +881,7 @@ Public Class MainScreen
             xmlnodes = xmlfile.SelectNodes("/blacklist/record")
 
             LoadDefinitionLabel.Invoke(New ChangeLabel(AddressOf SetLabelText),
-                                        New Object() {rm.GetString("FileAccessError", ci) & " [" & xmlnodes.Count & "]"})
+                                        New Object() {rm.GetString("LoadCustomBL", ci) & " [" & xmlnodes.Count & "]"})
 
             ReDim Preserve userblacklist_id(0 To xmlnodes.Count - 1)
             ReDim Preserve userblacklist_rulename(0 To xmlnodes.Count - 1)
@@ -1138,6 +1138,7 @@ Public Class MainScreen
     'Receive
     Private Function DownloadDefFile(ByVal download_server As String) As Date
         Dim FileStream As System.IO.FileStream = Nothing
+        Dim res As System.Net.HttpWebResponse = Nothing
 
         Dim rb() As Byte
         Dim bytesread As Integer
@@ -1149,7 +1150,6 @@ Public Class MainScreen
             WriteLogFile(FILENAME_TRANSFERLOG, "Connect to server " & download_server)
             Dim uri As String = "http://" & download_server & "/" & settings_definition_currentregion.ToLower & ".zip"
             Dim req As System.Net.HttpWebRequest
-            Dim res As System.Net.HttpWebResponse
             req = CType(Net.WebRequest.Create(uri), Net.HttpWebRequest)
             res = CType(req.GetResponse, Net.HttpWebResponse)
             Dim filelength As Integer = CInt(res.ContentLength)
@@ -1213,6 +1213,7 @@ Public Class MainScreen
                 FileStream.Close()
                 FileStream = Nothing
             End If
+            If res IsNot Nothing Then res.Close()
 
             Return Nothing
         End Try
