@@ -323,20 +323,20 @@ SkipLoop:
             ' Writes back into the stored array, so a rule without an end afterwards matches
             ' exactly its start number.
             If userblacklist_phonenumberend(z) = Nothing Then userblacklist_phonenumberend(z) = userblacklist_phonenumberstart(z)
-            Dim m1 As Decimal = CType(userblacklist_phonenumberstart(z), Decimal)
-            Dim m2 As Decimal
+            Dim blacklist_from As Decimal = CType(userblacklist_phonenumberstart(z), Decimal)
+            Dim blacklist_to As Decimal
             If userblacklist_phonenumberend(z) = Nothing Then
-                m2 = m1
+                blacklist_to = blacklist_from
             Else
-                m2 = CType(userblacklist_phonenumberend(z), Decimal)
+                blacklist_to = CType(userblacklist_phonenumberend(z), Decimal)
             End If
             ' Compares the caller's trailing digits, as many as the rule's start has. Example:
             ' start 5550100 and end 5550199 match 15550123, whose last seven digits are 5550123.
-            If check_phonenumber.Length >= CType(userblacklist_phonenumberstart(z).Length, Integer) Then
+            If check_phonenumber.Length >= userblacklist_phonenumberstart(z).Length Then
                 ' The rule's start decides how many digits are taken, so its start and end are
                 ' expected to be equally long.
-                Dim m3 As Decimal = CType(check_phonenumber.Substring(check_phonenumber.Length - userblacklist_phonenumberstart(z).Length), Decimal)
-                If m3 >= m1 AndAlso m3 <= m2 Then
+                Dim callerid_value As Decimal = CType(check_phonenumber.Substring(check_phonenumber.Length - userblacklist_phonenumberstart(z).Length), Decimal)
+                If callerid_value >= blacklist_from AndAlso callerid_value <= blacklist_to Then
                     Return True
                 End If
             End If
@@ -359,23 +359,23 @@ SkipLoop:
         Next
 
         'Check Range List
-        Dim tempstr As Integer
-        Dim p As Decimal
-        Dim n1 As Decimal
-        Dim n2 As Decimal
+        Dim length As Integer
+        Dim rangedb_callerid As Decimal
+        Dim rangedb_from As Decimal
+        Dim rangedb_to As Decimal
         For i As Integer = LBound(definition_rangedb_id) To UBound(definition_rangedb_id)
-            n1 = CType(definition_rangedb_phonenumberstart(i), Decimal)
-            n2 = CType(definition_rangedb_phonenumberend(i), Decimal)
+            rangedb_from = CType(definition_rangedb_phonenumberstart(i), Decimal)
+            rangedb_to = CType(definition_rangedb_phonenumberend(i), Decimal)
             ' A caller no longer than the range start is compared whole, with no digits dropped.
             If check_phonenumber.Length > definition_rangedb_phonenumberstart(i).Length Then
-                tempstr = check_phonenumber.Length - definition_rangedb_phonenumberstart(i).Length
+                length = check_phonenumber.Length - definition_rangedb_phonenumberstart(i).Length
                 ' Takes the last digits matching the length of the range start, then tests them
                 ' against start and end inclusive.
-                p = CType(check_phonenumber.Substring(tempstr, check_phonenumber.Length - tempstr), Decimal)
+                rangedb_callerid = CType(check_phonenumber.Substring(length, check_phonenumber.Length - length), Decimal)
             Else
-                p = CType(check_phonenumber, Decimal)
+                rangedb_callerid = CType(check_phonenumber, Decimal)
             End If
-            If p >= n1 AndAlso p <= n2 Then
+            If rangedb_callerid >= rangedb_from AndAlso rangedb_callerid <= rangedb_to Then
                 Return True
             End If
         Next

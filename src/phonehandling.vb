@@ -100,7 +100,7 @@ Module phonehandling
                 Dim length As Integer
                 Dim rangedb_from As Decimal
                 Dim rangedb_to As Decimal
-                Dim callerid_value1 As Decimal
+                Dim rangedb_callerid As Decimal
 
                 If current_benchmark_mode = True Then
                     startexceutiontime = DateTime.Now.TimeOfDay
@@ -278,14 +278,14 @@ Module phonehandling
 
                         If caller.Length > definition_rangedb_phonenumberstart(j).Length Then
                             length = caller.Length - definition_rangedb_phonenumberstart(j).Length
-                            callerid_value1 = CDec(caller.Substring(length, caller.Length - length))
+                            rangedb_callerid = CDec(caller.Substring(length, caller.Length - length))
                         Else
-                            callerid_value1 = CDec(caller)
+                            rangedb_callerid = CDec(caller)
                         End If
-                        If callerid_value1 >= rangedb_from Then
-                            If callerid_value1 <= rangedb_to Then
+                        If rangedb_callerid >= rangedb_from Then
+                            If rangedb_callerid <= rangedb_to Then
                                 current_callinfo.Type = CallType.RangeDB
-                                current_callinfo.CallerID = callerid_value1
+                                current_callinfo.CallerID = rangedb_callerid
                                 current_callinfo.CompanyName = definition_rangedb_companyname(j)
                                 current_callinfo.ID = definition_rangedb_id(j)
                                 current_callinfo.Action = settings_protection_rangedb
