@@ -52,18 +52,17 @@ Public Class CallEncyclopedia
                         'Phone Number Matches
                         If InStr(definition_maindb_phonenumber(x), searchword_phonenumber) > 0 Then
                             'setting call information
-                            Dim ci As CallInfo
-                            ' This block's ci hides the form-level ci passed to rm.GetString.
-                            ' Setting fields on an unassigned ci only works because CallInfo is a
-                            ' value type. PhoneNumberEnd is never set here, so ShowCallDefinition
+                            Dim entry As CallInfo
+                            ' Setting fields on an unassigned entry only works because CallInfo is
+                            ' a value type. PhoneNumberEnd is never set here, so ShowCallDefinition
                             ' shows one phone number line.
-                            ci.Type = CallType.MainDB
-                            ci.ID = definition_maindb_id(x)
-                            ci.PhoneNumberStart = definition_maindb_phonenumber(x)
-                            ci.CompanyName = definition_maindb_companyname(x)
+                            entry.Type = CallType.MainDB
+                            entry.ID = definition_maindb_id(x)
+                            entry.PhoneNumberStart = definition_maindb_phonenumber(x)
+                            entry.CompanyName = definition_maindb_companyname(x)
 
                             'adding to the search result
-                            searchresult.Add(ci)
+                            searchresult.Add(entry)
                         End If
                     Next
                 End If
@@ -74,14 +73,14 @@ Public Class CallEncyclopedia
                         'Compmany Name Matches
                         If InStr(definition_maindb_companyname(x), searchword_companyname) > 0 Then
                             'setting call information
-                            Dim ci As CallInfo
-                            ci.Type = CallType.MainDB
-                            ci.ID = definition_maindb_id(x)
-                            ci.PhoneNumberStart = definition_maindb_phonenumber(x)
-                            ci.CompanyName = definition_maindb_companyname(x)
+                            Dim entry As CallInfo
+                            entry.Type = CallType.MainDB
+                            entry.ID = definition_maindb_id(x)
+                            entry.PhoneNumberStart = definition_maindb_phonenumber(x)
+                            entry.CompanyName = definition_maindb_companyname(x)
 
                             'adding to the search result
-                            searchresult.Add(ci)
+                            searchresult.Add(entry)
                         End If
                     Next
                 End If
@@ -98,32 +97,32 @@ Public Class CallEncyclopedia
                         If Val(searchword_phonenumber) >= Val(definition_rangedb_phonenumberstart(x)) And _
                         Val(searchword_phonenumber) <= Val(definition_rangedb_phonenumberend(x)) Then
                             'setting call information
-                            Dim ci As CallInfo
+                            Dim entry As CallInfo
                             ' The number is checked against the start and end bounds, not as a
                             ' substring as in the other lists.
-                            ci.Type = CallType.RangeDB
-                            ci.ID = definition_rangedb_id(x)
-                            ci.PhoneNumberStart = definition_rangedb_phonenumberstart(x)
-                            ci.PhoneNumberEnd = definition_rangedb_phonenumberend(x)
-                            ci.CompanyName = definition_rangedb_companyname(x)
+                            entry.Type = CallType.RangeDB
+                            entry.ID = definition_rangedb_id(x)
+                            entry.PhoneNumberStart = definition_rangedb_phonenumberstart(x)
+                            entry.PhoneNumberEnd = definition_rangedb_phonenumberend(x)
+                            entry.CompanyName = definition_rangedb_companyname(x)
 
                             'adding to the search result
-                            searchresult.Add(ci)
+                            searchresult.Add(entry)
                         End If
                     End If
                     'Search by Company Name
                     If searchword_companyname <> Nothing Then
                         If InStr(definition_rangedb_companyname(x), searchword_companyname) > 0 Then
                             'setting call information
-                            Dim ci As CallInfo
-                            ci.Type = CallType.RangeDB
-                            ci.ID = definition_rangedb_id(x)
-                            ci.PhoneNumberStart = definition_rangedb_phonenumberstart(x)
-                            ci.PhoneNumberEnd = definition_rangedb_phonenumberend(x)
-                            ci.CompanyName = definition_rangedb_companyname(x)
+                            Dim entry As CallInfo
+                            entry.Type = CallType.RangeDB
+                            entry.ID = definition_rangedb_id(x)
+                            entry.PhoneNumberStart = definition_rangedb_phonenumberstart(x)
+                            entry.PhoneNumberEnd = definition_rangedb_phonenumberend(x)
+                            entry.CompanyName = definition_rangedb_companyname(x)
 
                             'adding to the search result
-                            searchresult.Add(ci)
+                            searchresult.Add(entry)
                         End If
                     End If
                 Next
@@ -137,14 +136,14 @@ Public Class CallEncyclopedia
                         'Number matches
                         If InStr(definition_whitemain_phonenumber(x), searchword_phonenumber) > 0 Then
                             'setting call information
-                            Dim ci As CallInfo
-                            ci.Type = CallType.WhiteMain
-                            ci.ID = definition_whitemain_id(x)
-                            ci.PhoneNumberStart = definition_whitemain_phonenumber(x)
-                            ci.CompanyName = definition_whitemain_companyname(x)
+                            Dim entry As CallInfo
+                            entry.Type = CallType.WhiteMain
+                            entry.ID = definition_whitemain_id(x)
+                            entry.PhoneNumberStart = definition_whitemain_phonenumber(x)
+                            entry.CompanyName = definition_whitemain_companyname(x)
 
                             'adding to the search result
-                            searchresult.Add(ci)
+                            searchresult.Add(entry)
                         End If
                     Next
                 End If
@@ -154,14 +153,14 @@ Public Class CallEncyclopedia
                     For x = LBound(definition_whitemain_id) To UBound(definition_whitemain_id)
                         If InStr(definition_whitemain_companyname(x), searchword_companyname) > 0 Then
                             'setting call information
-                            Dim ci As CallInfo
-                            ci.Type = CallType.WhiteMain
-                            ci.ID = definition_whitemain_id(x)
-                            ci.PhoneNumberStart = definition_whitemain_phonenumber(x)
-                            ci.CompanyName = definition_whitemain_companyname(x)
+                            Dim entry As CallInfo
+                            entry.Type = CallType.WhiteMain
+                            entry.ID = definition_whitemain_id(x)
+                            entry.PhoneNumberStart = definition_whitemain_phonenumber(x)
+                            entry.CompanyName = definition_whitemain_companyname(x)
 
                             'adding to the search result
-                            searchresult.Add(ci)
+                            searchresult.Add(entry)
                         End If
                     Next
                 End If
@@ -174,14 +173,14 @@ Public Class CallEncyclopedia
                 ' Listing ignores both search words and adds every entry of each selected list.
                 For x = LBound(definition_maindb_id) To UBound(definition_maindb_id)
                     'setting call information
-                    Dim ci As CallInfo
-                    ci.Type = CallType.MainDB
-                    ci.ID = definition_maindb_id(x)
-                    ci.PhoneNumberStart = definition_maindb_phonenumber(x)
-                    ci.CompanyName = definition_maindb_companyname(x)
+                    Dim entry As CallInfo
+                    entry.Type = CallType.MainDB
+                    entry.ID = definition_maindb_id(x)
+                    entry.PhoneNumberStart = definition_maindb_phonenumber(x)
+                    entry.CompanyName = definition_maindb_companyname(x)
 
                     'adding to the search result
-                    searchresult.Add(ci)
+                    searchresult.Add(entry)
                 Next
             End If
 
@@ -189,15 +188,15 @@ Public Class CallEncyclopedia
             If search_rangedb = True Then
                 For x = LBound(definition_rangedb_id) To UBound(definition_rangedb_id)
                     'setting call information
-                    Dim ci As CallInfo
-                    ci.Type = CallType.RangeDB
-                    ci.ID = definition_rangedb_id(x)
-                    ci.PhoneNumberStart = definition_rangedb_phonenumberstart(x)
-                    ci.PhoneNumberEnd = definition_rangedb_phonenumberend(x)
-                    ci.CompanyName = definition_rangedb_companyname(x)
+                    Dim entry As CallInfo
+                    entry.Type = CallType.RangeDB
+                    entry.ID = definition_rangedb_id(x)
+                    entry.PhoneNumberStart = definition_rangedb_phonenumberstart(x)
+                    entry.PhoneNumberEnd = definition_rangedb_phonenumberend(x)
+                    entry.CompanyName = definition_rangedb_companyname(x)
 
                     'adding to the search result
-                    searchresult.Add(ci)
+                    searchresult.Add(entry)
                 Next
             End If
 
@@ -205,14 +204,14 @@ Public Class CallEncyclopedia
             If search_whitemain = True Then
                 For x = LBound(definition_whitemain_id) To UBound(definition_whitemain_id)
                     'setting call information
-                    Dim ci As CallInfo
-                    ci.Type = CallType.WhiteMain
-                    ci.ID = definition_whitemain_id(x)
-                    ci.PhoneNumberStart = definition_whitemain_phonenumber(x)
-                    ci.CompanyName = definition_whitemain_companyname(x)
+                    Dim entry As CallInfo
+                    entry.Type = CallType.WhiteMain
+                    entry.ID = definition_whitemain_id(x)
+                    entry.PhoneNumberStart = definition_whitemain_phonenumber(x)
+                    entry.CompanyName = definition_whitemain_companyname(x)
 
                     'adding to the search result
-                    searchresult.Add(ci)
+                    searchresult.Add(entry)
                 Next
             End If
         End If
@@ -257,20 +256,20 @@ Public Class CallEncyclopedia
         'Show definition
         Me.TreeView.Nodes.Clear()
 
-        Dim sz As CallInfo
+        Dim entry As CallInfo
         ' ArrayList returns Object; this assignment unboxes it through an implicit conversion.
-        sz = searchresult(index)
-        TreeView.Nodes.Add("ID: " & sz.ID)
+        entry = searchresult(index)
+        TreeView.Nodes.Add("ID: " & entry.ID)
         ' An unset or empty end means a single number, as for main and white list entries, so the
         ' start/end labels are used only for ranges.
-        If sz.PhoneNumberEnd = Nothing Then
-            TreeView.Nodes.Item(0).Nodes.Add(rm.GetString("PhoneNumber", ci) & ": " & sz.PhoneNumberStart)
+        If entry.PhoneNumberEnd = Nothing Then
+            TreeView.Nodes.Item(0).Nodes.Add(rm.GetString("PhoneNumber", ci) & ": " & entry.PhoneNumberStart)
         Else
-            TreeView.Nodes.Item(0).Nodes.Add(rm.GetString("PhoneNumberStart", ci) & ": " & sz.PhoneNumberStart)
-            TreeView.Nodes.Item(0).Nodes.Add(rm.GetString("PhoneNumberEnd", ci) & ": " & sz.PhoneNumberEnd)
+            TreeView.Nodes.Item(0).Nodes.Add(rm.GetString("PhoneNumberStart", ci) & ": " & entry.PhoneNumberStart)
+            TreeView.Nodes.Item(0).Nodes.Add(rm.GetString("PhoneNumberEnd", ci) & ": " & entry.PhoneNumberEnd)
         End If
 
-        TreeView.Nodes.Item(0).Nodes.Add(rm.GetString("ClaimedIdentity", ci) & ": " & sz.CompanyName)
+        TreeView.Nodes.Item(0).Nodes.Add(rm.GetString("ClaimedIdentity", ci) & ": " & entry.CompanyName)
 
         'Show the first entry if defintion is available
         TreeView.Nodes.Item(0).ExpandAll()
