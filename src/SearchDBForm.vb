@@ -15,8 +15,7 @@ Public Class SearchDBForm
         ElseIf CallEncyclopedia.Search(CallEncyclopedia.SearchMode.AdvancedSearech, CompanyName.Text, PhoneNumber.Text, CBool(SearchMainDB.CheckState), CBool(SearchRangeDB.CheckState), CBool(SearchWhiteMain.CheckState)) Then
             Me.Close()
         Else
-            ' 64 is the Information message box style.
-            MsgBox(rm.GetString("RecordNotFound", ci), 64, Me.Text)
+            MsgBox(rm.GetString("RecordNotFound", ci), MsgBoxStyle.Information, Me.Text)
         End If
     End Sub
 

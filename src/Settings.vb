@@ -273,7 +273,7 @@ Public Class Settings
         If tempstr = Nothing Then
             MsgBox("Cannot read Device ID", MsgBoxStyle.Critical, "Error")
         Else
-            MsgBox(tempstr, 0, "Unique ID")
+            MsgBox(tempstr, MsgBoxStyle.OkOnly, "Unique ID")
         End If
 
     End Sub
