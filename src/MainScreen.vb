@@ -359,7 +359,7 @@ Public Class MainScreen
         UserBlacklist.ShowDialog()
     End Sub
 
-    Private Sub MenuItem4_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
+    Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
         'Minimize the application
         'the application will keep running in the background
         MinimizeMainScreen()
@@ -631,9 +631,6 @@ Public Class MainScreen
         'if the settings file is not exist
         If Not File.Exists(FILENAME_SETTINGS) Then
             'then create a new xml file
-
-            Dim setfirstrun As Boolean
-            setfirstrun = True
             Try
                 Dim writer As New System.Xml.XmlTextWriter(FILENAME_SETTINGS, Nothing)
                 With writer
@@ -781,7 +778,7 @@ Public Class MainScreen
                 End If
                 '/*******************************************************************/
                 settings_system_firstrun = CBool(xmlnode.SelectSingleNode("firstrun").InnerText)
-                settings_system_lang = CStr(xmlnode.SelectSingleNode("lang").InnerText).Trim
+                settings_system_lang = xmlnode.SelectSingleNode("lang").InnerText.Trim
                 '/*******************************************************************/
             Next
 
@@ -797,19 +794,15 @@ Public Class MainScreen
             Next
 
             xmlnodes = xmlfile.SelectNodes("/settings/definition")
-            'the xmlnode has no count function in itself
-            'the count of xmlnode will be handle by the xmlnodes by xmlnode.length
-            Dim definitionnodecount As Integer = -1
 
             'Load definition settings
             For Each xmlnode In xmlnodes
-                definitionnodecount += 1
-                settings_definition_currentregion = CStr(xmlnode.SelectSingleNode("currentregion").InnerText)
+                settings_definition_currentregion = xmlnode.SelectSingleNode("currentregion").InnerText
                 settings_definition_lastupdate = CDate(xmlnode.SelectSingleNode("lastupdate").InnerText)
                 settings_definition_deffilemodified = CDate(xmlnode.SelectSingleNode("deffilemodified").InnerText)
                 settings_definition_lastdownload_sucess = CBool(xmlnode.SelectSingleNode("lastdownloadsucess").InnerText)
-                settings_definition_preferred_uploadserver = CStr(xmlnode.SelectSingleNode("preferreduploadserver").InnerText)
-                settings_definition_preferred_downloadserver = CStr(xmlnode.SelectSingleNode("preferreddownloadserver").InnerText)
+                settings_definition_preferred_uploadserver = xmlnode.SelectSingleNode("preferreduploadserver").InnerText
+                settings_definition_preferred_downloadserver = xmlnode.SelectSingleNode("preferreddownloadserver").InnerText
             Next
 
             xmlnodes = xmlfile.SelectNodes("/settings/protection")
@@ -1101,6 +1094,7 @@ Public Class MainScreen
                                         ByVal submit_datetime As Date) As Boolean
         Try
             Dim submitserver As String = "http://" & submit_server & "/ucfsubmit.asp?app_key=YOUR_APP_KEY&"
+            ' Each value is escaped on its own, so an & or # in a name stays part of that name.
             Dim submitquery As String = _
                                 "app_user=" & System.Uri.EscapeDataString(submit_userid) & _
                                 "&newtelno=" & System.Uri.EscapeDataString(submit_phonenumber) & _
@@ -1108,16 +1102,13 @@ Public Class MainScreen
                                 "&newCallCat=" & submit_companycat & _
                                 "&newCompany=" & System.Uri.EscapeDataString(submit_companyname) & _
                                 "&newDateTime=" & System.Uri.EscapeDataString(submit_datetime.ToString("yyyy-MM-dd HH:mm:ss"))
-            Dim submitstring As String
-            ' Each value is escaped on its own, so an & or # in a name stays part of that name.
-            submitstring = submitserver & submitquery
 
             WriteLogFile(FILENAME_TRANSFERLOG, "Send to server " & submit_server & ": " & submitquery)
 
             Dim req As System.Net.HttpWebRequest
             Dim res As System.Net.HttpWebResponse
 
-            req = CType(Net.WebRequest.Create(submitstring), Net.HttpWebRequest)
+            req = CType(Net.WebRequest.Create(submitserver & submitquery), Net.HttpWebRequest)
             res = CType(req.GetResponse, Net.HttpWebResponse)
 
             If res.StatusCode = System.Net.HttpStatusCode.OK Or res.StatusCode = System.Net.HttpStatusCode.Accepted Then

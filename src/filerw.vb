@@ -2,7 +2,6 @@ Imports System.Xml
 Imports System.IO
 
 Module filerw
-    Private writetologfile As String
     ''' <summary>
     ''' Shared by XMLFileValidate and ValidationEventHandler; cleared at the start of each validation.
     ''' </summary>
@@ -232,11 +231,10 @@ Module filerw
         anyerror = False
         Try
             Dim XMLValidator As XmlDocument = New XmlDocument()
-            Dim schemafile As String = xsdfilename
             Dim messages As System.Xml.Schema.ValidationEventHandler
             XMLValidator.Load(xmlfilename)
             ' Nothing takes the target namespace from the schema itself.
-            XMLValidator.Schemas.Add(Nothing, schemafile)
+            XMLValidator.Schemas.Add(Nothing, xsdfilename)
             messages = New System.Xml.Schema.ValidationEventHandler(AddressOf ValidationEventHandler)
             ' Because a handler is passed, problems go to ValidationEventHandler instead of being
             ' thrown.

@@ -19,9 +19,7 @@ Module userid
         Dim hash() As Byte = md5.ComputeHash(bytes)
 
         Dim hexstring As String = BitConverter.ToString(hash, 0)
-        Dim resultgoal As String
         ' A 16-byte hash gives 32 lowercase hex characters once the dashes are removed.
-        resultgoal = Replace(hexstring.ToLower, "-", "")
-        Return resultgoal
+        Return Replace(hexstring.ToLower, "-", "")
     End Function
 End Module
