@@ -2,7 +2,7 @@ Option Compare Text
 
 Public Class InternBlacklist
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub InternBlacklist_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = rm.GetString("InternBlacklist", ci)
         QueueLabel.Text = rm.GetString("InternBLDesc", ci)
 
@@ -30,12 +30,12 @@ Public Class InternBlacklist
     End Sub
 
     Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
-        Dim aa As MsgBoxResult
+        Dim ans As MsgBoxResult
         ' A top-level node's Index equals its array index because RefreshScreen adds nodes in array
         ' order. It is read before the box, whose closing repaints and so rebuilds the tree.
         Dim index As Integer = TreeView1.SelectedNode.Index
-        aa = MsgBox(rm.GetString("SureToDelete", ci), MsgBoxStyle.Question + MsgBoxStyle.YesNo, rm.GetString("DeleteRecord", ci))
-        If aa = MsgBoxResult.Yes Then
+        ans = MsgBox(rm.GetString("SureToDelete", ci), MsgBoxStyle.Question + MsgBoxStyle.YesNo, rm.GetString("DeleteRecord", ci))
+        If ans = MsgBoxResult.Yes Then
             DeleteInternBlacklist(internblacklist_phonenumber(index))
             RefreshScreen()
         End If

@@ -1,9 +1,9 @@
 Option Compare Text
 Public Class ReportCalls
-    Private Sub ReportCaller_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
+    Private Sub ReportCalls_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
 
     End Sub
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub ReportCalls_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.Text = rm.GetString("ReportCalls", ci)
         QueueLabel.Text = rm.GetString("ReportCallsDesc", ci)
         MenuItem7.Text = rm.GetString("Back", ci)
@@ -71,7 +71,7 @@ Public Class ReportCalls
         End If
     End Sub
 
-    Private Sub MenuItem1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
+    Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
         ReportCallsForm.ShowDialog(ReportCallsForm.FormMode.Add, Nothing, Nothing, 0, 0, Nothing)
     End Sub
 End Class

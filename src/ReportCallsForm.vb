@@ -53,15 +53,15 @@ Public Class ReportCallsForm
         End If
 
         ' When no item has the wanted value, the combo keeps no selection.
-        For Each thing As ValueDescriptionPair In CompanyCat.Items
-            If thing.Value = tempCompanyCat Then
-                CompanyCat.SelectedItem = thing
+        For Each vdp As ValueDescriptionPair In CompanyCat.Items
+            If vdp.Value = tempCompanyCat Then
+                CompanyCat.SelectedItem = vdp
                 Exit For
             End If
         Next
-        For Each catthing As ValueDescriptionPair In CallCat.Items
-            If catthing.Value = tempCallCategory Then
-                CallCat.SelectedItem = catthing
+        For Each vdp As ValueDescriptionPair In CallCat.Items
+            If vdp.Value = tempCallCategory Then
+                CallCat.SelectedItem = vdp
                 Exit For
             End If
         Next
@@ -70,7 +70,7 @@ Public Class ReportCallsForm
     End Function
 
 
-    Private Sub ReportCallerForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub ReportCallsForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' Save only calls Close, so validation and saving happen here. Cancel sets dontsave first
         ' to skip all of it.
         If dontsave = False Then
@@ -162,20 +162,19 @@ Public Class ReportCallsForm
     End Sub
 
     Private Function CheckSubmitQueue(ByVal check_phonenumber As String, ByVal check_datetime As Date) As Boolean
-        Dim counter As Integer = 0
-        Dim SearchX As XmlNodeList
-        Dim Searcher As XmlDocument = New XmlDocument
-        Searcher.Load(FILENAME_SUBMITQUEUE)
+        Dim matches As XmlNodeList
+        Dim xmldoc As XmlDocument = New XmlDocument
+        xmldoc.Load(FILENAME_SUBMITQUEUE)
         ' Returns True when any record in the queue has the same timestamp to the second.
-        SearchX = Searcher.SelectNodes("//record[@datetime='" & check_datetime.ToString("yyyy-MM-dd HH:mm:ss") & "']")
+        matches = xmldoc.SelectNodes("//record[@datetime='" & check_datetime.ToString("yyyy-MM-dd HH:mm:ss") & "']")
 
-        If SearchX.Count > 0 Then
+        If matches.Count > 0 Then
             Return True
         End If
         Return False
     End Function
 
-    Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
+    Private Sub MenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
         ' Set before Close so the Closing handler neither validates nor saves.
         dontsave = True
         Me.Close()

@@ -88,14 +88,14 @@ Public Class UserBlacklist
 
     Private Sub DeleteRecord(ByRef target_id As String)
         Try
-            Dim temp As New Xml.XmlDocument
-            temp.Load(FILENAME_USERBLACKLIST)
+            Dim xmldoc As New Xml.XmlDocument
+            xmldoc.Load(FILENAME_USERBLACKLIST)
 
             ' If no record has this id, SelectSingleNode returns Nothing and RemoveChild throws;
             ' the Catch below logs it and warns the user.
-            temp.DocumentElement.RemoveChild(temp.DocumentElement.SelectSingleNode("record[@id='" & target_id & "']"))
+            xmldoc.DocumentElement.RemoveChild(xmldoc.DocumentElement.SelectSingleNode("record[@id='" & target_id & "']"))
 
-            temp.Save(FILENAME_USERBLACKLIST)
+            xmldoc.Save(FILENAME_USERBLACKLIST)
 
             MainScreen.LoadUserBlacklist()
         Catch ex As Exception
